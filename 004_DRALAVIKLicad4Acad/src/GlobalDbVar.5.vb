@@ -16,7 +16,7 @@ Partial Module GlobalDbVar
 
         Public Function LiDB_GetType30(ByVal strArtNo As String) As TYPE30
             'Type 30: S-Leg
-            Dim SPart3DdataDB As New Resources.ResourceManager("Licad4Plant3D_V19 (2013).Resources", System.Reflection.Assembly.GetExecutingAssembly)
+            Dim SPart3DdataDB As Resources.ResourceManager = My.Resources.ResourceManager
 
             ' With targets the function's own return variable, so each field below is written
             ' straight into the returned record; fields not assigned here keep their default
@@ -64,9 +64,7 @@ Partial Module GlobalDbVar
                         Dim strFctnName As String = System.Reflection.MethodBase.GetCurrentMethod().Name
                         ' The format arguments are {0} function name, {1} article number, {2} line
                         ' break and {3} SQL text. CommandText is read here, while Cmd is still
-                        ' alive inside the Using. The string comes from a ResourceManager with a
-                        ' fixed base name. If the key is absent, GetString returns Nothing and
-                        ' String.Format throws ArgumentNullException instead of EPart3DdataDB.
+                        ' alive inside the Using. The string comes from the plug-in's own resources.
                         Throw New EPart3DdataDB(String.Format(SPart3DdataDB.GetString("FunctionX0PartX1NotFoundInDataTableX2SQLX3"), strFctnName, strArtNo, vbCrLf, Cmd.CommandText))
                     End If
                 End Using

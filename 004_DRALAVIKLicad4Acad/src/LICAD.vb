@@ -620,16 +620,16 @@ Public Class LICAD
             ReDim PartStructure(-1)
             Supportdata = Nothing
 
-            If DimLib.DimDataDb.Dbok <> 0 Then
+            If GlobalDbVar.DimDataDb.Dbok <> 0 Then
                 MsgBox(My.Resources.CanTOpenTheDatabaseExitingFunction)
                 Return 0
             End If
 
-            DimLib.DimDataDb.DBopen()
+            GlobalDbVar.DimDataDb.DBopen()
             dPipeKind = ""
             LogAndPrint("Get Position of Support from AutoCAD")
             'Get Position from Autocad Supportsymbol
-            If GetInfo(ConfigNo, Position, Orientation, ConPoint, ConPointNormal, ConPoint2, ConPoint2Normal, PipeDiameter, Trapeze2ZOffset, dWidth, dPipeKind, sHangerMarkNo).Equals(0) Then
+            If SupportDef.GetInfo(ConfigNo, Position, Orientation, ConPoint, ConPointNormal, ConPoint2, ConPoint2Normal, PipeDiameter, Trapeze2ZOffset, dWidth, dPipeKind, sHangerMarkNo).Equals(0) Then
                 ' RunLicad runs only when GetInfo returns 0.
                 RunLicad(SelectedSupportOid, sHangerMarkNo, ConfigNo, Position, Orientation, ConPoint, ConPointNormal, ConPoint2, ConPoint2Normal, PipeDiameter, Trapeze2ZOffset, dWidth, dPipeKind)
 
@@ -640,7 +640,7 @@ Public Class LICAD
             ShowExceptionMessage(ex)
         Finally
             ' The database is closed on every exit, including the early return above.
-            DimLib.DimDataDb.DBclose()
+            GlobalDbVar.DimDataDb.DBclose()
         End Try
 
     End Function

@@ -183,6 +183,8 @@ Namespace My
         ''' </summary>
         Private Shared m_UserConfigFile As String = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "DRALAVIK", "AutoCAD plugins",
             System.IO.Path.GetFileNameWithoutExtension(System.Reflection.Assembly.GetExecutingAssembly().Location), "LICAD3Dplugin.xml")
+        Private Shared m_UserConfig As New ClsLicad4AcadUserXmlConfig
+        Private Shared m_GlobalConfig As New ClsLicad4AcadGlobalXmlConfig
 #End Region
 
 #Region "subroutines"
@@ -210,7 +212,7 @@ Namespace My
                 userWriter.Formatting = System.Xml.Formatting.Indented
                 userWriter.Indentation = 1
                 userWriter.IndentChar = ControlChars.Tab
-                userXmlSerializer.Serialize(userWriter, myxx.m_UserConfig)
+                userXmlSerializer.Serialize(userWriter, m_UserConfig)
                 userWriter.Close()
             Catch ex As System.Exception
                 LogAndPrint(ex)
@@ -247,7 +249,7 @@ Namespace My
                 End If
             End If
             If (System.IO.File.Exists(acadPlugInConfigFile)) Then
-                ' If reading or deserializing throws, the error is shown and myxx.m_GlobalConfig
+                ' If reading or deserializing throws, the error is shown and m_GlobalConfig
                 ' keeps whatever value it had before.
                 Try
                     Dim globalXmlSerializer As New System.Xml.Serialization.XmlSerializer(GetType(ClsLicad4AcadGlobalXmlConfig))
@@ -256,7 +258,7 @@ Namespace My
                     ' With no resolver, an external DTD or entity that the file references is not
                     ' fetched.
                     globalReader.XmlResolver = Nothing
-                    myxx.m_GlobalConfig = CType(globalXmlSerializer.Deserialize(globalReader), ClsLicad4AcadGlobalXmlConfig)
+                    m_GlobalConfig = CType(globalXmlSerializer.Deserialize(globalReader), ClsLicad4AcadGlobalXmlConfig)
                     globalReader.Close()
                 Catch ex As System.Exception
                     LogAndPrint(ex)
@@ -264,14 +266,14 @@ Namespace My
                 End Try
             Else
                 Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(My.Resources.CommonConfigurationFileDoesnTExistUsingDef)
-                myxx.m_GlobalConfig = New ClsLicad4AcadGlobalXmlConfig()
+                m_GlobalConfig = New ClsLicad4AcadGlobalXmlConfig()
             End If
         End Sub
 
         ''' <summary>
         ''' A missing user file is replaced by defaults, which are written at once so the file
         ''' exists on the next start. A file that exists but cannot be read is reported, and
-        ''' myxx.m_UserConfig is left unchanged.
+        ''' m_UserConfig is left unchanged.
         ''' </summary>
         Public Shared Sub LoadUserSettings()
             If (System.IO.File.Exists(m_UserConfigFile)) Then
@@ -280,7 +282,7 @@ Namespace My
                     Dim userFS As New FileStream(m_UserConfigFile, FileMode.Open)
                     Dim userReader As New System.Xml.XmlTextReader(userFS)
                     userReader.XmlResolver = Nothing
-                    myxx.m_UserConfig = CType(userXmlSerializer.Deserialize(userReader), ClsLicad4AcadUserXmlConfig)
+                    m_UserConfig = CType(userXmlSerializer.Deserialize(userReader), ClsLicad4AcadUserXmlConfig)
                     userReader.Close()
                 Catch ex As System.Exception
                     LogAndPrint(ex)
@@ -288,7 +290,7 @@ Namespace My
                 End Try
             Else
                 Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(My.Resources.UserConfigurationFileDoesnTExistUsingDefau)
-                myxx.m_UserConfig = New ClsLicad4AcadUserXmlConfig()
+                m_UserConfig = New ClsLicad4AcadUserXmlConfig()
                 saveUserSettings()
             End If
         End Sub
