@@ -20,4 +20,27 @@ Public Module TestHost
         Return session
     End Function
 
+    ''' <summary>
+    ''' Runs the action and answers each modal box (MsgBox, MessageBox, modal dialog) that opens meanwhile with the
+    ''' given result, as a user's click would. Returns the text of each box (caption: message).
+    ''' </summary>
+    Public Function AnswerBoxes(action As Action, Optional answer As DialogResult = DialogResult.OK) As List(Of String)
+        Dim seen As New List(Of String)
+        Dim before = Application.OpenForms.Cast(Of Form)().ToList()
+        Using timer As New Timer With {.Interval = 50}
+            AddHandler timer.Tick,
+                Sub()
+                    For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso Not before.Contains(f)).ToList()
+                        Dim field = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                        seen.Add(box.Text & ": " & If(field IsNot Nothing, CStr(field.GetValue(box)), ""))
+                        before.Add(box)
+                        box.DialogResult = answer
+                    Next
+                End Sub
+            timer.Start()
+            action()
+        End Using
+        Return seen
+    End Function
+
 End Module
