@@ -1,4 +1,9 @@
+Imports Res = DRALAVIK.Licad4Acad.My.Resources.Resources
+
 Public Class StartTests
+
+    Private ReadOnly UserSettingsFile As String = IO.Path.Combine(TestHost.SettingsHome, "DRALAVIK", "AutoCAD plugins", "DRALAVIKLicad4Acad", "LICAD3Dplugin.xml")
+    Private ReadOnly GlobalSettingsFile As String = IO.Path.Combine(IO.Path.GetDirectoryName(TestHost.PluginPath), "LICAD3Dplugin.xml")
 
     <Fact>
     Public Sub HostRegistersEveryCommandOfThePlugIn()
@@ -9,6 +14,52 @@ Public Class StartTests
                 Assert.Contains(name, host.CommandNames, StringComparer.OrdinalIgnoreCase)
             Next
         Finally
+            host.Finish()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub StartPrintsTheLoadedLineWritesTheUserSettingsAndTerminateSavesThem()
+        If IO.File.Exists(UserSettingsFile) Then IO.File.Delete(UserSettingsFile)
+        Dim host = TestHost.Start()
+        Try
+            Assert.Contains(String.Format(Res.DOTNET_assembly_XXX_loaded, TestHost.PluginPath, "1.0.0.0"), host.Transcript)
+            Assert.True(IO.File.Exists(UserSettingsFile))
+            IO.File.Delete(UserSettingsFile)
+        Finally
+            host.Finish()
+        End Try
+        Assert.True(IO.File.Exists(UserSettingsFile))
+    End Sub
+
+    <Fact>
+    Public Sub LoadIsAbortedByAnotherHostVersionOrAMissingCatalogue()
+        Dim host As AcadHost.HostSession = Nothing
+        Dim boxes = TestHost.AnswerBoxes(Sub() host = TestHost.Start(22))
+        Assert.Contains(boxes, Function(b) b.Contains(String.Format(Res.AssemblyDesignedForAutoCADVersionX0XX1Plea, 21, vbCrLf, "22.0")))
+        Assert.Null(host.ExtensionApplication)
+        Assert.Empty(host.CommandNames)
+
+        IO.File.WriteAllText(GlobalSettingsFile, "<ClsLicad4AcadGlobalXmlConfig><DatabaseName>/nowhere/catalog.fdb</DatabaseName></ClsLicad4AcadGlobalXmlConfig>")
+        Try
+            boxes = TestHost.AnswerBoxes(Sub() host = TestHost.Start())
+        Finally
+            IO.File.Delete(GlobalSettingsFile)
+        End Try
+        Assert.Contains(boxes, Function(b) b.Contains(String.Format(Res.DatabaseFileX0NotFound, "/nowhere/catalog.fdb")))
+        Assert.Contains(Res.LoadingAborted, host.Transcript)
+        Assert.Null(host.ExtensionApplication)
+    End Sub
+
+    <Fact>
+    Public Sub ADrawingWithoutTheSupportLayerGetsTheWarningWhenOpened()
+        Dim host = TestHost.Start()
+        Try
+            Assert.DoesNotContain(Res.Licad4AcadSelectedLayerForDRALAVIKSupportsNo, host.Transcript)
+            DRALAVIK.Licad4Acad.My.LicadAcadPlugInSettings.Layer_Support = "DRALAVIK_SUPPORTS"
+            Assert.Contains(Res.Licad4AcadSelectedLayerForDRALAVIKSupportsNo, host.Execute("NEW"))
+        Finally
+            DRALAVIK.Licad4Acad.My.LicadAcadPlugInSettings.Layer_Support = "0"
             host.Finish()
         End Try
     End Sub
