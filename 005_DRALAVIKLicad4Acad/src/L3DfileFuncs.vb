@@ -899,8 +899,6 @@ ExitNow:
             dbt.TextString = lHangerMark
             dbt.Layer = My.LicadAcadPlugInSettings.Layer_Hangermark
             dbt.Height = My.LicadAcadPlugInSettings.HangermarkFontHeight
-            ' Zangle is in degrees and DBText.Rotation takes radians, so 90 becomes π/2.
-            dbt.Rotation = GlobalVars.Supportdata.Zangle * (Math.PI / 180.0)
             dbt.Position = Point3d.Origin
             dbt.HorizontalMode = TextHorizontalMode.TextCenter
             dbt.VerticalMode = TextVerticalMode.TextVerticalMid
@@ -996,8 +994,7 @@ ExitNow:
                             End If
 
                             Dim lExtents As Extents3d = lSolid3d.MassProperties.Extents
-                            lExtents.MinPoint.TransformBy(Matrix3d.Displacement(PartStructure(UBound(PartStructure)).Pos.GetAsVector))
-                            lExtents.MaxPoint.TransformBy(Matrix3d.Displacement(PartStructure(UBound(PartStructure)).Pos.GetAsVector))
+                            lExtents.TransformBy(Matrix3d.Displacement(PartStructure(UBound(PartStructure)).Pos.GetAsVector))
 
                             ' The first part seeds the running box and later parts only widen it.
                             ' Parts that return no geometry or throw do not change it.
@@ -1091,12 +1088,12 @@ ExitNow:
 
             ' The box was built from part positions relative to the support. Adding the support
             ' coordinates moves it to where the support sits in the drawing.
-            Xmin(0) = Xmin(0) + GlobalVars.Supportdata.Xcoor
-            Xmin(1) = Xmin(1) + GlobalVars.Supportdata.Ycoor
-            Xmin(2) = Xmin(2) + GlobalVars.Supportdata.Zcoor
-            Xmax(0) = Xmax(0) + GlobalVars.Supportdata.Xcoor
-            Xmax(1) = Xmax(1) + GlobalVars.Supportdata.Ycoor
-            Xmax(2) = Xmax(2) + GlobalVars.Supportdata.Zcoor
+            Xmin(0) = Xmin(0) + GlobalVars.Supportdata.Xcoor * scalefactor
+            Xmin(1) = Xmin(1) + GlobalVars.Supportdata.Ycoor * scalefactor
+            Xmin(2) = Xmin(2) + GlobalVars.Supportdata.Zcoor * scalefactor
+            Xmax(0) = Xmax(0) + GlobalVars.Supportdata.Xcoor * scalefactor
+            Xmax(1) = Xmax(1) + GlobalVars.Supportdata.Ycoor * scalefactor
+            Xmax(2) = Xmax(2) + GlobalVars.Supportdata.Zcoor * scalefactor
 
             ZoomWindow(New Point3d(Xmin(0), Xmin(1), Xmin(2)), New Point3d(Xmax(0), Xmax(1), Xmax(2)))
         End If
