@@ -24,9 +24,9 @@ Public Class DocumentEventManager
 	End Sub
 
 	Public Shared Function GetInstance() As DocumentEventManager
-		If myInstance Is Nothing Then
-			' The first call builds the instance, and the constructor also attaches the
-			' document handlers.
+		If myInstance Is Nothing OrElse Not myInstance.HandlersEnabled Then
+			' The first call, and the first after Terminate disabled the handlers, builds the
+			' instance, and the constructor also attaches the document handlers.
 			myInstance = New DocumentEventManager
 		End If
 		Return myInstance

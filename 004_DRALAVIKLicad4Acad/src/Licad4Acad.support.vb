@@ -61,8 +61,12 @@ Public Class SupportDef
 
                 Dim stype As String = ConfigNo.ToString
 
-                ' Overwrites any incoming value, so every jig receives "H".
+                ' Overwrites any incoming value. The pipe centre jig below hands on the kind the user chose.
                 PipeKind = "H"
+
+                ' The support the user selected before the command (pick-first set), when exactly one object is selected.
+                Dim pickFirst As PromptSelectionResult = ed.SelectImplied()
+                GlobObjects.SelectedSupportOid = If(pickFirst.Status = PromptStatus.OK AndAlso pickFirst.Value.Count = 1, pickFirst.Value.GetObjectIds()(0), Nothing)
 
                 ' get IFC indata hangermark from default
                 If GlobObjects.SelectedSupportOid <> Nothing Then
@@ -130,6 +134,7 @@ Public Class SupportDef
                     SupportOrientation = jigPC.SupportOrientation
                     ' The jig can change ConfigNo, and the branch below follows the jig's value.
                     ConfigNo = jigPC.ConfigNo
+                    PipeKind = jigPC.PipeKind
                     ' The same rotation from the pipe centre pick is handed to every following
                     ' jig.
                     Dim tmpMat As Matrix3d = jigPC.RotationMatrix ' rotation vom pipeapoint

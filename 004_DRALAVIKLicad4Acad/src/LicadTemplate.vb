@@ -128,6 +128,12 @@ Public Class LiJig_PipeCenter
         End Get
     End Property
 
+    Public ReadOnly Property PipeKind() As String
+        Get
+            Return m_PipeKind
+        End Get
+    End Property
+
     Public ReadOnly Property RotationMatrix As Matrix3d
         Get
             Return m_RotMat
@@ -179,8 +185,8 @@ Public Class LiJig_PipeCenter
                     ' and resConfig keeps its earlier value.
                     If m_ConfigNo = 1 And m_PipeKind = "V" Then
                         m_ed.WriteMessage(String.Format(My.Resources.Resources.VerticalPipeSupportWithConfigNoX0NotPossib, m_ConfigNo.ToString()) & vbCrLf)
-                        ' -5005 is no PromptStatus value the loop tests for, so it is not
-                        ' Keyword and the loop ends.
+                        ' -5005 is PromptStatus.Keyword, so the loop runs the drag again and the
+                        ' user picks anew (another kind or configuration).
                         status = -5005
                         keyword = ""
                     Else

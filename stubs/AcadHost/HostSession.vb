@@ -5,6 +5,7 @@
 ' Host commands:
 '   ERASE        next line: hex handles (as LIST shows them) separated by spaces/commas, or L = last entity added
 '                to model space; erases them (Database.ObjectErased) inside the command events "ERASE"
+'   SELECT       next line: hex handles; they become the pick-first set (Editor.SelectImplied) of the next commands
 '   NEW          opens a new drawing and makes it current
 '   MEASUREMENT  next line: 0 (English) or 1 (Metric); Enter keeps the value
 '   ZOOM         its window part: "_W" then two points (or a point and the opposite corner); the window is
@@ -36,7 +37,7 @@ Public Class HostSession
     Private m_App As IExtensionApplication
     Private ReadOnly m_Commands As New Dictionary(Of String, MethodInfo)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly m_Instances As New Dictionary(Of Document, Dictionary(Of Type, Object))
-    Private Shared ReadOnly s_HostCommands As String() = {"ERASE", "NEW", "MEASUREMENT", "ZOOM", "LIST"}
+    Private Shared ReadOnly s_HostCommands As String() = {"ERASE", "SELECT", "NEW", "MEASUREMENT", "ZOOM", "LIST"}
 
     ''' <summary>Zoom windows (two corners each) the ZOOM command was given.</summary>
     Public ReadOnly Property ZoomWindows As New List(Of Point3d())
@@ -264,6 +265,11 @@ Public Class HostSession
     Private Sub RunHostCommand(name As String, doc As Document)
         Dim ed = doc.Editor, db = doc.Database
         Select Case name
+            Case "SELECT"
+                Dim a As String = ed.Ask("Select objects (hex handles):", Nothing)
+                If a = HostLink.CancelWord Then Return
+                Dim ids As List(Of ObjectId) = HostLink.ParseHandles(db, a)
+                If ids Is Nothing Then HostLink.WriteLine("*Invalid selection*") Else ed.SetImpliedSelection(ids.ToArray())
             Case "NEW"
                 Core.Application.DocumentManager.Add("")
             Case "LIST"
