@@ -29,13 +29,7 @@ Friend Module BlockGroup_Utils
                 ' Open the Block table record Model space for write
                 Dim btr As BlockTableRecord = tr.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
                 Dim block As Entity = internal_MakePartBlock(CurEntity, db, tr)
-                Dim Faktor As Double
-                ' The coordinates come in millimetres and are scaled into drawing units. For
-                ' example, a factor of 0.001 turns x = 1500 into 1.5.
-                Faktor = MM2AcadUnits(db)
-                x = x * Faktor
-                y = y * Faktor
-                z = z * Faktor
+                ' The coordinates come in drawing units (the picked point, or the origin).
                 MoveObject(block, x, y, z)
                 btr.AppendEntity(block)
                 'Tell the transcation about the new block

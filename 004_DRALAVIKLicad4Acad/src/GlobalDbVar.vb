@@ -21,6 +21,7 @@ Partial Module GlobalDbVar
         Protected Const DEFAULT_DB_FILENAME As String = "Dralavik3Dcatalog_db"
 
         Protected Friend m_conn As Common.DbConnection
+        Private m_connBefore As New Stack(Of Common.DbConnection)
 
         Public MustOverride ReadOnly Property order_by_TypNr As String
 
@@ -79,15 +80,17 @@ Partial Module GlobalDbVar
         End Function
 
         ''' <summary>
-        ''' Each call puts a new connection in m_conn. DBclose acts only on the connection opened
-        ''' last.
+        ''' Each call puts a new connection in m_conn. DBclose closes the connection opened last and
+        ''' puts back the one before it, which an open dialog may still use.
         ''' </summary>
         Public Sub DBopen()
+            m_connBefore.Push(m_conn)
             m_conn = CreateDbConnection()
             m_conn.Open()
         End Sub
         Public Sub DBclose()
             m_conn.Close()
+            m_conn = m_connBefore.Pop()
         End Sub
 
         ''' <summary>

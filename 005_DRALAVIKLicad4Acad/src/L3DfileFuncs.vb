@@ -516,7 +516,7 @@ Module L3DfileFuncs
         GlobalVars.LiBreiteEing = GlobalVars.Supportdata.breiteEingabe
         GlobalVars.LiBreiteOrig = GlobalVars.Supportdata.breiteDB
 
-        If My.LicadAcadPlugInSettings.Show_Hangermark = True Then
+        If My.LicadAcadPlugInSettings.HangermarkVisible = True Then
             lHangerMark = Trim(GlobalVars.Supportdata.Hangermark)
             If lHangerMark = "" Then
                 lHangerMark = Trim(GlobalVars.Supportdata.LicadDrwNo)
@@ -886,7 +886,7 @@ ExitNow:
         GlobalVars.LiBreiteEing = GlobalVars.Supportdata.breiteEingabe
         GlobalVars.LiBreiteOrig = GlobalVars.Supportdata.breiteDB
 
-        If My.LicadAcadPlugInSettings.Show_Hangermark = True Then
+        If My.LicadAcadPlugInSettings.HangermarkVisible = True Then
             lHangerMark = Trim(GlobalVars.Supportdata.Hangermark)
             If lHangerMark = "" Then
                 lHangerMark = Trim(GlobalVars.Supportdata.LicadDrwNo)
