@@ -39,7 +39,7 @@ Public Class L3dImportTests
 
     ''' <summary>Back to the defaults (Terminate saves the settings for the next session).</summary>
     Private Shared Sub Reset()
-        Settings.Layer_Support = "0" : Settings.Layer_Hangermark = "0" : Settings.Show_Hangermark = False
+        Settings.Layer_Support = "0" : Settings.Layer_Hangermark = "0" : Settings.HangermarkVisible = False
         Settings.SkipOverrideDialog = False : Settings.ZoomToSupport = False : Settings.PartAsBlock = True
     End Sub
 
@@ -81,7 +81,7 @@ Public Class L3dImportTests
         Dim host = Start()
         Try
             AddLayers(host, "SUPPORTS", "MARKS")
-            Settings.Layer_Support = "SUPPORTS" : Settings.Layer_Hangermark = "MARKS" : Settings.Show_Hangermark = True
+            Settings.Layer_Support = "SUPPORTS" : Settings.Layer_Hangermark = "MARKS" : Settings.HangermarkVisible = True
             Dim boxes = TestHost.AnswerBoxes(Sub() host.Execute("-L4AL10L3DIMP", WriteL3d("HM-001.l3d", "HM-001")))
             Assert.Empty(boxes)
             Read(host, Function(tr, bt)

@@ -29,6 +29,7 @@ Namespace My
         Private m_Layer_Support As String = "0"
         Private m_LoggingEnabled As Boolean = False
         Private m_PartAsBlock As Boolean = True
+        Private m_Show_Hangermark As Boolean = False
         Private m_SkipOverrideDialog As Boolean = False
         Private m_ZoomToSupport As Boolean = False
 #End Region
@@ -113,6 +114,15 @@ Namespace My
             End Get
             Set(value As Boolean)
                 m_PartAsBlock = value
+            End Set
+        End Property
+
+        Public Property Show_Hangermark() As Boolean
+            Get
+                Return m_Show_Hangermark
+            End Get
+            Set(value As Boolean)
+                m_Show_Hangermark = value
             End Set
         End Property
 
@@ -394,6 +404,15 @@ Namespace My
             End Get
             Set(value As Boolean)
                 m_UserConfig.PartAsBlock = value
+            End Set
+        End Property
+
+        Public Shared Property Show_Hangermark() As Boolean
+            Get
+                Return m_UserConfig.Show_Hangermark
+            End Get
+            Set(value As Boolean)
+                m_UserConfig.Show_Hangermark = value
             End Set
         End Property
 
