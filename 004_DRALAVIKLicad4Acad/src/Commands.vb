@@ -21,6 +21,7 @@ Public Class Commands
     Private Const CMD_PREFIX As String = "L4AL10" 'CMD_PREFIX was previously "L10" but changed since LICAD needs L10L... as commands
     Private Const CMD_OPEN_SET_DIALOG As String = "L4AL10SET"
     Private Const CMD_PLACE_PART As String = "L4AL10PART"
+    Private Const CMD_EXPORT_PARTS As String = "L4AL10EXPORT"
     Private Const CMD_L3D_IMPORT As String = "L4AL10L3DIMP"
     ''' <summary>
     ''' A leading hyphen marks the command-line variant. It prompts for a path instead of showing a
@@ -80,6 +81,26 @@ Public Class Commands
             Try
                 Dim formInsPartManager As New InsPartManDialog
                 Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(Application.MainWindow.Handle, formInsPartManager)
+            Catch ex As System.Exception
+                ShowExceptionMessage(ex)
+            End Try
+        End If
+    End Sub
+
+    <CommandMethod("L4A_", CMD_EXPORT_PARTS, CommandFlags.Modal)> _
+    Public Shared Sub lise_export()
+        Dim currentMethod As String = System.Reflection.MethodBase.GetCurrentMethod.Name
+        LogAndPrint("Command " + CMD_EXPORT_PARTS + " / method( " + currentMethod + " ) called")
+        If My.LicadAcadPlugInSettings.LoggingEnabled Then
+            Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(String.Format(My.Resources.LoggingInformationWillBeWrittenToTheFileX0, My.Application.Log.DefaultFileLogWriter.FullLogFileName))
+        End If
+
+        CheckSettings.CheckDbSettings(False)
+
+        If IsDwgOk4PlugIn() Then
+            Try
+                Dim formExport As New ExportDialog
+                Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(Application.MainWindow.Handle, formExport)
             Catch ex As System.Exception
                 ShowExceptionMessage(ex)
             End Try
