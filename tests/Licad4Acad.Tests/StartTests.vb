@@ -10,7 +10,7 @@ Public Class StartTests
         Dim host = TestHost.Start()
         Try
             For Each name In {"L4AL10SET", "L4AL10PART", "L4AL10L3DIMP", "-L4AL10L3DIMP", "L4AL10LICAD", "L4AL10LICAD1", "L4AL10LICAD2",
-                              "L4AL10LICAD3", "L4AL10LICAD4", "L4AL10LICAD5", "L4AL10LICADmod"}
+                              "L4AL10LICAD3", "L4AL10LICAD4", "L4AL10LICAD5", "L4AL10LICADmod", "L4AL10EXPORT"}
                 Assert.Contains(name, host.CommandNames, StringComparer.OrdinalIgnoreCase)
             Next
         Finally
