@@ -54,6 +54,13 @@ Public Class LICAD
         End If
     End Function
 
+    Public Delegate Function GetInfoFunction(ByRef ConfigNo As Integer, ByRef PipeCenterPt As Point3d, ByRef SupportOrientation As Vector3d, ByRef ConPt As Point3d, ByRef ConPtNormal As Vector3d, ByRef ConPt2 As Point3d, ByRef ConPt2Normal As Vector3d, ByRef PipeDiameter As Double, ByRef Trapeze2Zoffset As Double, ByRef Width As Double, ByRef PipeKind As String, ByRef sHangerMarkNo As String) As Integer
+    ''' <summary>
+    ''' The support definition CreateSupport asks: this plug-in's SupportDef.GetInfo, or the one a plug-in start sets
+    ''' (the Plant 3D plug-in's, which picks a pipe or support).
+    ''' </summary>
+    Public Shared GetInfo As GetInfoFunction = AddressOf SupportDef.GetInfo
+
     Private width As Double
     Private Trapeze2Zoffset As Double
     Private PipeKind As String = ""
@@ -629,7 +636,7 @@ Public Class LICAD
             dPipeKind = ""
             LogAndPrint("Get Position of Support from AutoCAD")
             'Get Position from Autocad Supportsymbol
-            If SupportDef.GetInfo(ConfigNo, Position, Orientation, ConPoint, ConPointNormal, ConPoint2, ConPoint2Normal, PipeDiameter, Trapeze2ZOffset, dWidth, dPipeKind, sHangerMarkNo).Equals(0) Then
+            If GetInfo(ConfigNo, Position, Orientation, ConPoint, ConPointNormal, ConPoint2, ConPoint2Normal, PipeDiameter, Trapeze2ZOffset, dWidth, dPipeKind, sHangerMarkNo).Equals(0) Then
                 ' RunLicad runs only when GetInfo returns 0.
                 RunLicad(SelectedSupportOid, sHangerMarkNo, ConfigNo, Position, Orientation, ConPoint, ConPointNormal, ConPoint2, ConPoint2Normal, PipeDiameter, Trapeze2ZOffset, dWidth, dPipeKind)
 

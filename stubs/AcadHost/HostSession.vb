@@ -11,6 +11,9 @@
 '   ZOOM         its window part: "_W" then two points (or a point and the opposite corner); the window is
 '                printed and recorded (ZoomWindows); other options are not simulated
 '   LIST         prints the drawing: layers, model-space entities, block definitions with entities and xdata
+'   PLANTPROJECT next line: a folder; opens it as the Plant project (PlantApplication.CurrentProject)
+'   PLANTDWG     makes the current drawing part of the open Plant project
+'   PIPE         next lines: start point, end point, outer diameter; routes a straight Plant pipe in model space
 ' Strings sent with Document.SendStringToExecute are queued as typed input and run after the current command
 ' (a space ends each answer). Every command raises CommandWillStart and CommandEnded / CommandCancelled (a prompt
 ' was cancelled) / CommandFailed (it threw) on the current document.
@@ -25,6 +28,9 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.Internal
 Imports Autodesk.AutoCAD.Runtime
+Imports Autodesk.ProcessPower.PlantInstance
+Imports Autodesk.ProcessPower.PnP3dObjects
+Imports Autodesk.ProcessPower.ProjectManager
 
 ''' <summary>One host session; also the in-process API for tests (one session at a time per process).</summary>
 Public Class HostSession
@@ -37,7 +43,7 @@ Public Class HostSession
     Private m_App As IExtensionApplication
     Private ReadOnly m_Commands As New Dictionary(Of String, MethodInfo)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly m_Instances As New Dictionary(Of Document, Dictionary(Of Type, Object))
-    Private Shared ReadOnly s_HostCommands As String() = {"ERASE", "SELECT", "NEW", "MEASUREMENT", "ZOOM", "LIST"}
+    Private Shared ReadOnly s_HostCommands As String() = {"ERASE", "SELECT", "NEW", "MEASUREMENT", "ZOOM", "LIST", "PLANTPROJECT", "PLANTDWG", "PIPE"}
 
     ''' <summary>Zoom windows (two corners each) the ZOOM command was given.</summary>
     Public ReadOnly Property ZoomWindows As New List(Of Point3d())
@@ -80,6 +86,7 @@ Public Class HostSession
         HostLink.Out = m_Out
         HostLink.ReadLine = Function(p) NextLine(False)
         HostLink.SendString = AddressOf QueueSent
+        PlantApplication.CurrentProject = Nothing
         Core.Application.DocumentManager.Add("")
         Return pluginPath Is Nothing OrElse Load(pluginPath)
     End Function
@@ -270,6 +277,28 @@ Public Class HostSession
                 If a = HostLink.CancelWord Then Return
                 Dim ids As List(Of ObjectId) = HostLink.ParseHandles(db, a)
                 If ids Is Nothing Then HostLink.WriteLine("*Invalid selection*") Else ed.SetImpliedSelection(ids.ToArray())
+            Case "PLANTPROJECT"
+                Dim a As String = ed.Ask("Project folder:", Nothing)
+                If a = HostLink.CancelWord Then Return
+                If IO.Directory.Exists(a) Then PlantApplication.CurrentProject = New PlantProject(a) Else HostLink.WriteLine("Folder not found.")
+            Case "PLANTDWG"
+                If PlantApplication.CurrentProject Is Nothing Then
+                    HostLink.WriteLine("No Plant project is open.")
+                ElseIf Not PlantApplication.CurrentProject.Drawings.Contains(db) Then
+                    PlantApplication.CurrentProject.Drawings.Add(db)
+                End If
+            Case "PIPE"
+                Dim p1, p2 As Point3d
+                If Not AskPoint(ed, "Start point:", p1) OrElse Not AskPoint(ed, "End point:", p2) Then Return
+                Dim a As String = ed.Ask("Outer diameter:", Nothing)
+                Dim d As Double
+                If Not Double.TryParse(a, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, d) Then HostLink.WriteLine("Requires a number.") : Return
+                Using tr As Transaction = db.TransactionManager.StartTransaction()
+                    Dim p As New Pipe(p1, p2, d)
+                    DirectCast(tr.GetObject(db.ModelSpaceId, OpenMode.ForWrite), BlockTableRecord).AppendEntity(p)
+                    tr.AddNewlyCreatedDBObject(p, True)
+                    tr.Commit()
+                End Using
             Case "NEW"
                 Core.Application.DocumentManager.Add("")
             Case "LIST"

@@ -359,10 +359,11 @@ Namespace Autodesk.AutoCAD.EditorInput
         End Function
 
         ''' <summary>Answer: hex handles separated by spaces or commas, a keyword (raises KeywordInput), Enter (= Error,
-        ''' nothing selected) or cancel. The filter is not applied: the typed handles decide.</summary>
+        ''' nothing selected) or cancel. The filter is not applied: the typed handles decide. The keywords are not added
+        ''' to the message (the caller writes them into it).</summary>
         Public Function GetSelection(options As PromptSelectionOptions, filter As SelectionFilter) As PromptSelectionResult
             Do
-                Dim line As String = Ask(If(options.MessageForAdding = "", "Select objects:", options.MessageForAdding), options.Keywords)
+                Dim line As String = Ask(If(options.MessageForAdding = "", "Select objects:", options.MessageForAdding), Nothing)
                 If line = HostLink.CancelWord Then Return New PromptSelectionResult(PromptStatus.Cancel, Nothing)
                 If line = "" Then Return New PromptSelectionResult(PromptStatus.Error, Nothing)
                 Dim k As String = options.Keywords.Match(line)

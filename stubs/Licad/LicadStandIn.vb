@@ -119,7 +119,7 @@ Namespace LicadStandIn
             Next
 
             If Not String.IsNullOrEmpty(s.ProjectDatabasePath) AndAlso IO.Directory.Exists(s.ProjectDatabasePath) Then
-                IO.File.WriteAllLines(SupportFile(s.ProjectDatabasePath, s.HangerMarkNo), {"ConfigurationNumber " & CStr(input.ConfigurationNumber)}.Concat(lines))
+                IO.File.WriteAllLines(SupportFile(s.ProjectDatabasePath, s.HangerMarkNo), {"ConfigurationNumber " & CStr(input.ConfigurationNumber), "PipeDiameter " & CStr(input.Pipe.Diameter)}.Concat(lines))
             End If
             Return s
         End Function
