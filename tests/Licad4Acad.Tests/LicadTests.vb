@@ -47,10 +47,6 @@ Public Class LicadTests
         Return found
     End Function
 
-    Private Shared Function Pt(p As Point3d) As String
-        Return String.Format(Globalization.CultureInfo.InvariantCulture, "{0:0.###},{1:0.###},{2:0.###}", p.X, p.Y, p.Z)
-    End Function
-
     Private Function Stored(mark As String) As String
         Return IO.Path.Combine(ProjectDir, mark & ".support.txt")
     End Function

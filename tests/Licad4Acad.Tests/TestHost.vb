@@ -20,6 +20,11 @@ Public Module TestHost
         Return session
     End Function
 
+    ''' <summary>A point as the tests compare it: "x,y,z", invariant, three decimals at most.</summary>
+    Public Function Pt(p As Autodesk.AutoCAD.Geometry.Point3d) As String
+        Return String.Format(Globalization.CultureInfo.InvariantCulture, "{0:0.###},{1:0.###},{2:0.###}", p.X, p.Y, p.Z)
+    End Function
+
     ''' <summary>
     ''' Runs the action and answers each modal box (MsgBox, MessageBox, modal dialog) that opens meanwhile with the
     ''' given result, as a user's click would. Returns the text of each box (caption: message).

@@ -46,10 +46,6 @@ Public Class Plant3DTests
         Return found
     End Function
 
-    Private Shared Function Pt(p As Point3d) As String
-        Return String.Format(Globalization.CultureInfo.InvariantCulture, "{0:0.###},{1:0.###},{2:0.###}", p.X, p.Y, p.Z)
-    End Function
-
     <Fact>
     Public Sub LoadingThePlugInStartsThePlant3DPartWithItsCommands()
         Dim host = Start()
