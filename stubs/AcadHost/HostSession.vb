@@ -11,6 +11,8 @@
 '   ZOOM         its window part: "_W" then two points (or a point and the opposite corner); the window is
 '                printed and recorded (ZoomWindows); other options are not simulated
 '   LIST         prints the drawing: layers, model-space entities, block definitions with entities and xdata
+'   LAYER        next line: a layer name; makes that layer in the current drawing (as -LAYER New)
+'   DWGPROPS     next lines: a custom property's name and its value (an empty name changes nothing)
 '   PLANTPROJECT next line: a folder; opens it as the Plant project (PlantApplication.CurrentProject)
 '   PLANTDWG     makes the current drawing part of the open Plant project
 '   PIPE         next lines: start point, end point, outer diameter; routes a straight Plant pipe in model space
@@ -43,7 +45,7 @@ Public Class HostSession
     Private m_App As IExtensionApplication
     Private ReadOnly m_Commands As New Dictionary(Of String, MethodInfo)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly m_Instances As New Dictionary(Of Document, Dictionary(Of Type, Object))
-    Private Shared ReadOnly s_HostCommands As String() = {"ERASE", "SELECT", "NEW", "MEASUREMENT", "ZOOM", "LIST", "PLANTPROJECT", "PLANTDWG", "PIPE"}
+    Private Shared ReadOnly s_HostCommands As String() = {"ERASE", "SELECT", "NEW", "MEASUREMENT", "ZOOM", "LIST", "LAYER", "DWGPROPS", "PLANTPROJECT", "PLANTDWG", "PIPE"}
 
     ''' <summary>Zoom windows (two corners each) the ZOOM command was given.</summary>
     Public ReadOnly Property ZoomWindows As New List(Of Point3d())
@@ -301,6 +303,21 @@ Public Class HostSession
                 End Using
             Case "NEW"
                 Core.Application.DocumentManager.Add("")
+            Case "LAYER"
+                Dim a As String = ed.Ask("Enter name for new layer:", Nothing)
+                If a = "" OrElse a = HostLink.CancelWord Then Return
+                If db.LayerExists(a) Then HostLink.WriteLine("Layer """ & a & """ already exists.") : Return
+                Using tr As Transaction = db.TransactionManager.StartTransaction()
+                    Dim layer As New LayerTableRecord With {.Name = a}
+                    DirectCast(tr.GetObject(db.LayerTableId, OpenMode.ForWrite), LayerTable).Add(layer)
+                    tr.AddNewlyCreatedDBObject(layer, True)
+                    tr.Commit()
+                End Using
+            Case "DWGPROPS"
+                Dim key As String = ed.Ask("Custom property name:", Nothing)
+                If key = "" OrElse key = HostLink.CancelWord Then Return
+                Dim value As String = ed.Ask("Value:", Nothing)
+                If value <> HostLink.CancelWord Then db.SetCustomProperty(key, value)
             Case "LIST"
                 HostLink.WriteLine(HostLink.Dump(db).TrimEnd(ChrW(10)))
             Case "MEASUREMENT"

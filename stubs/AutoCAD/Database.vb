@@ -245,7 +245,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public Delegate Sub ObjectErasedEventHandler(sender As Object, e As ObjectErasedEventArgs)
 
-    ''' <summary>Summary info of a drawing; only the custom properties (test fixtures set them with Database.SetCustomProperty).</summary>
+    ''' <summary>Summary info of a drawing; only the custom properties (set with Database.SetCustomProperty).</summary>
     Public Structure DatabaseSummaryInfo
         Friend Props As Dictionary(Of String, String)
         Public ReadOnly Property CustomProperties As IDictionaryEnumerator
@@ -308,7 +308,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Set
         End Property
 
-        ''' <summary>Stand-in fixture hook: sets a custom drawing property (as the host's DWGPROPS dialog would).</summary>
+        ''' <summary>Sets a custom drawing property (the host's DWGPROPS command).</summary>
         Public Sub SetCustomProperty(key As String, value As String)
             m_Props(key) = value
         End Sub

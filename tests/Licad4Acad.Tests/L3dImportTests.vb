@@ -65,22 +65,11 @@ Public Class L3dImportTests
         Return br.Name & " " & Text(br.Position) & " " & Math.Round(br.Rotation * 180 / Math.PI) & " " & Text(Point3d.Origin + br.Normal) & " " & br.Layer
     End Function
 
-    Private Shared Sub AddLayers(host As AcadHost.HostSession, ParamArray names As String())
-        Using tr = host.Database.TransactionManager.StartTransaction()
-            Dim lt = DirectCast(tr.GetObject(host.Database.LayerTableId, OpenMode.ForWrite), LayerTable)
-            For Each n In names
-                Dim ltr As New LayerTableRecord With {.Name = n}
-                lt.Add(ltr) : tr.AddNewlyCreatedDBObject(ltr, True)
-            Next
-            tr.Commit()
-        End Using
-    End Sub
-
     <Fact>
     Public Sub TypedPathGivesOneSupportBlockWithThePartsAtTheirOffsets()
         Dim host = Start()
         Try
-            AddLayers(host, "SUPPORTS", "MARKS")
+            host.Execute("LAYER", "SUPPORTS", "LAYER", "MARKS")
             Settings.Layer_Support = "SUPPORTS" : Settings.Layer_Hangermark = "MARKS" : Settings.HangermarkVisible = True
             Dim boxes = TestHost.AnswerBoxes(Sub() host.Execute("-L4AL10L3DIMP", WriteL3d("HM-001.l3d", "HM-001")))
             Assert.Empty(boxes)

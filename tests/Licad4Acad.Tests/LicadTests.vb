@@ -20,7 +20,7 @@ Public Class LicadTests
         TestCatalog.Clear("TYP62")
         TestCatalog.Insert("TYP62", "TypNr", "620001", "a", 20, "B", 100, "x", 20)
         Dim host = TestHost.Start()
-        host.Database.SetCustomProperty("DRALAVIK_LICAD_V10_PRJ_DIR", ProjectDir)
+        host.Execute("DWGPROPS", "DRALAVIK_LICAD_V10_PRJ_DIR", ProjectDir)
         Return host
     End Function
 
@@ -104,7 +104,7 @@ Public Class LicadTests
     End Sub
 
     <Fact>
-    Public Sub ErasingTheSupportDeletesItInTheLicadProject()
+    Public Sub ErasingTheSupportDeletesItInTheLicadProjectThatTheDrawingNames()
         Dim host = Start("620001 0 0 100")
         Try
             Run(host, "L4AL10LICAD1", "1000,2000,3000", "1000,2000,4500")
@@ -112,6 +112,11 @@ Public Class LicadTests
             Assert.True(IO.File.Exists(Stored(s.Item2)))
             Assert.Contains(Res.SupportDeletedInLICAD, Run(host, "ERASE", s.Item1.ToString("X")))
             Assert.False(IO.File.Exists(Stored(s.Item2)))
+
+            Run(host, "L4AL10LICAD1", "5000,2000,3000", "5000,2000,4500")
+            s = Supports(host).Single()
+            Assert.Contains(Res.ErrorLICADProjectDirectoryDoesnTExist, Run(host, "DWGPROPS", "DRALAVIK_LICAD_V10_PRJ_DIR", ProjectDir & "-gone", "ERASE", s.Item1.ToString("X")))
+            Assert.True(IO.File.Exists(Stored(s.Item2)))
         Finally
             host.Finish()
         End Try

@@ -178,15 +178,7 @@ Public Class SettingsAndPartTests
 
     Private Shared Function StartWithLayers() As HostSession
         Dim host = TestHost.Start()
-        Using tr = host.Database.TransactionManager.StartTransaction()
-            Dim layers = DirectCast(tr.GetObject(host.Database.LayerTableId, OpenMode.ForWrite), LayerTable)
-            For Each name In {"SUPPORTS", "MARKS"}
-                Dim layer As New LayerTableRecord With {.Name = name}
-                layers.Add(layer)
-                tr.AddNewlyCreatedDBObject(layer, True)
-            Next
-            tr.Commit()
-        End Using
+        host.Execute("LAYER", "SUPPORTS", "LAYER", "MARKS")
         Return host
     End Function
 

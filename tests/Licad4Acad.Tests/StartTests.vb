@@ -58,6 +58,8 @@ Public Class StartTests
             Assert.DoesNotContain(Res.Licad4AcadSelectedLayerForDRALAVIKSupportsNo, host.Transcript)
             DRALAVIK.Licad4Acad.My.LicadAcadPlugInSettings.Layer_Support = "DRALAVIK_SUPPORTS"
             Assert.Contains(Res.Licad4AcadSelectedLayerForDRALAVIKSupportsNo, host.Execute("NEW"))
+            Assert.Contains("Layers: 0, DRALAVIK_SUPPORTS", host.Execute("LAYER", "DRALAVIK_SUPPORTS", "LIST"))
+            Assert.DoesNotContain(Res.Licad4AcadSelectedLayerForDRALAVIKSupportsNo, host.Execute("L4AL10LICAD1", "*Cancel*"))
         Finally
             DRALAVIK.Licad4Acad.My.LicadAcadPlugInSettings.Layer_Support = "0"
             host.Finish()
