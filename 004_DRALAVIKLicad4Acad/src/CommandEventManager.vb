@@ -10,6 +10,13 @@ Public Class CommandEventManager
 
 	Private m_Doc As Document = Nothing
 	Private ObjEventMgr As ObjectEventManager = Nothing
+	Private SupportObjEventMgr As Object = Nothing
+
+	''' <summary>
+	''' Makes a second erase recorder beside ObjectEventManager, set where a plug-in start runs (the Plant 3D
+	''' plug-in's, for its supports); Nothing in the Acad plug-in.
+	''' </summary>
+	Public Shared CreateSupportObjectEventManager As Func(Of Database, Object) = Nothing
 
 	Public Sub New(ForDoc As Document)
 		Dim ActMethod As String = System.Reflection.MethodBase.GetCurrentMethod.Name
@@ -58,6 +65,7 @@ Public Class CommandEventManager
 		End If
 		' Read the list before DisableCmdExitEventHandling sets ObjEventMgr to Nothing.
 		Dim s As List(Of KeyValuePair(Of ObjectId, String)) = ObjEventMgr.SelectedSupports
+		If SupportObjEventMgr IsNot Nothing Then s.AddRange(SupportObjEventMgr.SelectedSupports)
 		DisableCmdExitEventHandling()
 		Try
 			If e.GlobalCommandName.ToUpper.Equals("ERASE") Then
@@ -138,6 +146,7 @@ Public Class CommandEventManager
 					' The flag and ObjEventMgr are set together, so while the flag is True a
 					' manager exists.
 					ObjEventMgr = New ObjectEventManager(m_Doc.Database)
+					If CreateSupportObjectEventManager IsNot Nothing Then SupportObjEventMgr = CreateSupportObjectEventManager(m_Doc.Database)
 				Else
 					Throw New Exception(String.Format(My.Resources.Resources.X0X1M_DocIsNothing, Me, ActMethod))
 				End If
@@ -155,6 +164,8 @@ Public Class CommandEventManager
 				' The flag guarantees ObjEventMgr was created in EnableCmdExitEventHandling.
 				ObjEventMgr.DisableEventHandling()
 				ObjEventMgr = Nothing
+				If SupportObjEventMgr IsNot Nothing Then SupportObjEventMgr.DisableEventHandling()
+				SupportObjEventMgr = Nothing
 				If Not m_Doc Is Nothing Then
 					RemoveHandler m_Doc.CommandCancelled, AddressOf CommandCancelledEventHandler
 					RemoveHandler m_Doc.CommandEnded, AddressOf CommandEndedEventHandler

@@ -488,14 +488,14 @@ Public Class LICAD
 
                     'Old Support deletion
                     If OldSupOid <> Nothing Then
-                        ' The old block reference and its block definition are erased together in
-                        ' one transaction. Any failure here is swallowed, and the new support is
-                        ' still added.
+                        ' The old support (a block reference, or a Plant 3D support shown by its symbol
+                        ' block) and its block definition are erased together in one transaction. Any
+                        ' failure here is swallowed, and the new support is still added.
                         Try
                             Using tr As Transaction = acApp.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                                 Using dlock As Autodesk.AutoCAD.ApplicationServices.DocumentLock = acApp.DocumentManager.MdiActiveDocument.LockDocument
-                                    Dim br As BlockReference = DirectCast(tr.GetObject(OldSupOid, OpenMode.ForRead), BlockReference)
-                                    Dim bt As BlockTableRecord = DirectCast(tr.GetObject(br.BlockTableRecord, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead), BlockTableRecord)
+                                    Dim br As Entity = DirectCast(tr.GetObject(OldSupOid, OpenMode.ForRead), Entity)
+                                    Dim bt As BlockTableRecord = DirectCast(tr.GetObject(If(TypeOf br Is BlockReference, DirectCast(br, BlockReference).BlockTableRecord, CObj(br).SymbolId), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead), BlockTableRecord)
                                     ' Both objects are opened for read and must be upgraded to
                                     ' write before Erase.
                                     br.UpgradeOpen()

@@ -27,14 +27,27 @@ Module xDataFuncs
     End Sub
 
     ''' <summary>
-    ''' The support's xdata: who made it ("LICAD_OLE" or "L3DIMP") and its hanger mark (GlobalVars.Supportdata).
+    ''' The support's xdata: who made it ("LICAD_OLE" or "L3DIMP") and its hanger mark (GlobalVars.Supportdata); for a
+    ''' support LICAD returned also its pipe centre ("PipeCenter", in mm) and building points ("ConPt1", "ConPt2", in
+    ''' drawing units), as the Plant 3D SupportDef.GetInfo reads them back.
     ''' </summary>
     Public Function XdataForDralavikSupport(ByVal SupportGeneratedBy As String) As ResultBuffer
         RegisterApp(SUPPORT_APP)
-        Return New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, SUPPORT_APP),
-                                New TypedValue(DxfCode.ExtendedDataAsciiString, SupportGeneratedBy),
-                                New TypedValue(DxfCode.ExtendedDataAsciiString, "Hangermark"),
-                                New TypedValue(DxfCode.ExtendedDataAsciiString, If(GlobalVars.Supportdata.Hangermark, "")))
+        Dim rb As New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, SUPPORT_APP),
+                                   New TypedValue(DxfCode.ExtendedDataAsciiString, SupportGeneratedBy),
+                                   New TypedValue(DxfCode.ExtendedDataAsciiString, "Hangermark"),
+                                   New TypedValue(DxfCode.ExtendedDataAsciiString, If(GlobalVars.Supportdata.Hangermark, "")))
+        With GlobalVars.Supportdata
+            If .ConnectionPoints IsNot Nothing Then
+                rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "PipeCenter"))
+                rb.Add(New TypedValue(DxfCode.ExtendedDataXCoordinate, .PipeCenter))
+                For i As Integer = 0 To .ConnectionPoints.Length - 1
+                    rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "ConPt" & (i + 1)))
+                    rb.Add(New TypedValue(DxfCode.ExtendedDataXCoordinate, .ConnectionPoints(i) * CDbl(UnitConverter.MM2AcadUnits(HostApplicationServices.WorkingDatabase))))
+                Next
+            End If
+        End With
+        Return rb
     End Function
 
     ''' <summary>

@@ -16,6 +16,9 @@
 '   PLANTPROJECT next line: a folder; opens it as the Plant project (PlantApplication.CurrentProject)
 '   PLANTDWG     makes the current drawing part of the open Plant project
 '   PIPE         next lines: start point, end point, outer diameter; routes a straight Plant pipe in model space
+'   PLANTSUPPORT next lines: hex handles of a support block reference and of the pipe it sits on, then a support class
+'                (a loaded type of that name deriving from Support); the reference becomes a support of that class
+'                in its place, whose symbol is the reference's block, connected to the pipe
 ' Strings sent with Document.SendStringToExecute are queued as typed input and run after the current command
 ' (a space ends each answer). Every command raises CommandWillStart and CommandEnded / CommandCancelled (a prompt
 ' was cancelled) / CommandFailed (it threw) on the current document.
@@ -45,7 +48,7 @@ Public Class HostSession
     Private m_App As IExtensionApplication
     Private ReadOnly m_Commands As New Dictionary(Of String, MethodInfo)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly m_Instances As New Dictionary(Of Document, Dictionary(Of Type, Object))
-    Private Shared ReadOnly s_HostCommands As String() = {"ERASE", "SELECT", "NEW", "MEASUREMENT", "ZOOM", "LIST", "LAYER", "DWGPROPS", "PLANTPROJECT", "PLANTDWG", "PIPE"}
+    Private Shared ReadOnly s_HostCommands As String() = {"ERASE", "SELECT", "NEW", "MEASUREMENT", "ZOOM", "LIST", "LAYER", "DWGPROPS", "PLANTPROJECT", "PLANTDWG", "PIPE", "PLANTSUPPORT"}
 
     ''' <summary>Zoom windows (two corners each) the ZOOM command was given.</summary>
     Public ReadOnly Property ZoomWindows As New List(Of Point3d())
@@ -105,12 +108,7 @@ Public Class HostSession
                 Return If(IO.File.Exists(file), Assembly.LoadFrom(file), Nothing)
             End Function
         Try
-            Dim asm As Assembly = Assembly.LoadFrom(IO.Path.GetFullPath(path))
-            Try
-                types = asm.GetTypes()
-            Catch ex As ReflectionTypeLoadException
-                types = ex.Types.Where(Function(t) t IsNot Nothing).ToArray()
-            End Try
+            types = TypesOf(Assembly.LoadFrom(IO.Path.GetFullPath(path)))
             Dim appType As Type = types.FirstOrDefault(Function(t) t.IsClass AndAlso Not t.IsAbstract AndAlso GetType(IExtensionApplication).IsAssignableFrom(t))
             If appType IsNot Nothing Then
                 Dim app = DirectCast(Activator.CreateInstance(appType, True), IExtensionApplication)
@@ -129,6 +127,15 @@ Public Class HostSession
             Next
         Next
         Return True
+    End Function
+
+    ''' <summary>The types of the assembly that can be loaded.</summary>
+    Private Shared Function TypesOf(asm As Assembly) As Type()
+        Try
+            Return asm.GetTypes()
+        Catch ex As ReflectionTypeLoadException
+            Return ex.Types.Where(Function(t) t IsNot Nothing).ToArray()
+        End Try
     End Function
 
     ''' <summary>Feeds the lines as if typed, runs them, and returns the output they produced. A prompt that finds
@@ -300,6 +307,25 @@ Public Class HostSession
                     DirectCast(tr.GetObject(db.ModelSpaceId, OpenMode.ForWrite), BlockTableRecord).AppendEntity(p)
                     tr.AddNewlyCreatedDBObject(p, True)
                     tr.Commit()
+                End Using
+            Case "PLANTSUPPORT"
+                Dim block As List(Of ObjectId) = HostLink.ParseHandles(db, ed.Ask("Support block (hex handle):", Nothing))
+                Dim pipe As List(Of ObjectId) = HostLink.ParseHandles(db, ed.Ask("Pipe it sits on (hex handle):", Nothing))
+                Dim className As String = ed.Ask("Support class:", Nothing)
+                If block Is Nothing OrElse block.Count <> 1 OrElse Not TypeOf block(0).Target Is BlockReference OrElse
+                   pipe Is Nothing OrElse pipe.Count <> 1 OrElse Not TypeOf pipe(0).Target Is Pipe Then HostLink.WriteLine("*Invalid selection*") : Return
+                Dim supportType As Type = AppDomain.CurrentDomain.GetAssemblies().Where(Function(a) Not a.IsDynamic).SelectMany(AddressOf TypesOf) _
+                    .FirstOrDefault(Function(t) t.Name = className AndAlso GetType(Support).IsAssignableFrom(t))
+                If supportType Is Nothing Then HostLink.WriteLine("Support class """ & className & """ not found.") : Return
+                Using tr As Transaction = db.TransactionManager.StartTransaction()
+                    Dim br = DirectCast(tr.GetObject(block(0), OpenMode.ForWrite), BlockReference)
+                    Dim support = DirectCast(Activator.CreateInstance(supportType), Support)
+                    support.SymbolId = br.BlockTableRecord : support.Transform = br.BlockTransform : support.Layer = br.Layer
+                    DirectCast(tr.GetObject(db.ModelSpaceId, OpenMode.ForWrite), BlockTableRecord).AppendEntity(support)
+                    tr.AddNewlyCreatedDBObject(support, True)
+                    br.Erase()
+                    tr.Commit()
+                    ConnectionManager.Connections.Add(New Connection(support.ObjectId, pipe(0)))
                 End Using
             Case "NEW"
                 Core.Application.DocumentManager.Add("")

@@ -100,6 +100,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return Extents3d.Around(SamplePoints())
             End Get
         End Property
+        ''' <summary>What LIST shows of the entity after its layer: its extents, or a host type's own data.</summary>
+        Friend Overridable Function ListText() As String
+            Return "  extents=" & Internal.HostLink.Pt(GeometricExtents.MinPoint) & "-" & Internal.HostLink.Pt(GeometricExtents.MaxPoint)
+        End Function
         ''' <summary>Points on the entity (for extents and region normals).</summary>
         Friend Overridable Function SamplePoints() As List(Of Point3d)
             Return New List(Of Point3d)

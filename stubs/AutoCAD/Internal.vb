@@ -6,6 +6,8 @@ Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("Plant3DStandIn")>
+
 Namespace Autodesk.AutoCAD.Internal
 
     ''' <summary>Marks the stand-in assembly.</summary>
@@ -104,7 +106,7 @@ Namespace Autodesk.AutoCAD.Internal
             ElseIf TypeOf e Is Circle Then
                 s &= "  center=" & Pt(DirectCast(e, Circle).Center) & "  radius=" & Num(DirectCast(e, Circle).Radius)
             Else
-                s &= "  extents=" & Pt(e.GeometricExtents.MinPoint) & "-" & Pt(e.GeometricExtents.MaxPoint)
+                s &= e.ListText()
             End If
             Dim xd As ResultBuffer = e.XData
             If xd IsNot Nothing Then s &= vbLf & "      xdata: " & xd.ToString()

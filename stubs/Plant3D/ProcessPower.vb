@@ -1,9 +1,11 @@
 ' Stand-in for the Plant 3D host's .NET API: namespaces Autodesk.ProcessPower.* (the open project, whether the
 ' current drawing belongs to it, pipes and supports). Only what the plug-in calls. The host program (AcadHost)
-' opens a project, adds drawings to it and routes pipes (its commands PLANTPROJECT, PLANTDWG, PIPE).
+' opens a project, adds drawings to it, routes pipes and turns support blocks into supports (its commands PLANTPROJECT,
+' PLANTDWG, PIPE, PLANTSUPPORT).
 Imports System.Runtime.CompilerServices
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.AutoCAD.Internal
 
 <Assembly: InternalsVisibleTo("AcadHost")>
 
@@ -80,25 +82,51 @@ Namespace Autodesk.ProcessPower.PnP3dObjects
         End Property
     End Class
 
-    ''' <summary>A pipe support; its symbol is a block whose xdata the plug-in reads. Nothing here creates one.</summary>
+    ''' <summary>A pipe support of a support class (this or a derived type); its symbol is a block definition whose xdata
+    ''' the plug-in reads. The host program makes one from a support block (PLANTSUPPORT).</summary>
     Public Class Support
         Inherits Part
-        Public ReadOnly Property SymbolId As ObjectId
+        Private m_SymbolId As ObjectId
+        ''' <summary>Its place: the transform of the block reference it was made from.</summary>
+        Friend Property Transform As Matrix3d = Matrix3d.Identity
+        Public Property SymbolId As ObjectId
+            Get
+                Return m_SymbolId
+            End Get
+            Friend Set(value As ObjectId)
+                m_SymbolId = value
+            End Set
+        End Property
+        Public Overrides Sub TransformBy(m As Matrix3d)
+            Transform = m * Transform
+        End Sub
+        Friend Overrides Function ListText() As String
+            Dim symbol As BlockTableRecord = TryCast(SymbolId.Target, BlockTableRecord)
+            Return "  symbol=" & If(symbol Is Nothing, "", symbol.Name) & "  position=" & HostLink.Pt(Point3d.Origin.TransformBy(Transform))
+        End Function
     End Class
 
     Public Class Connection
         Public ReadOnly Property ObjectId1 As ObjectId
         Public ReadOnly Property ObjectId2 As ObjectId
+        Friend Sub New(id1 As ObjectId, id2 As ObjectId)
+            ObjectId1 = id1 : ObjectId2 = id2
+        End Sub
     End Class
 
     Public Class ConnectionCollection
         Inherits ObjectModel.Collection(Of Connection)
     End Class
 
-    ''' <summary>Parts joined to each other. The host routes single pipes, so no part has a connection.</summary>
+    ''' <summary>Parts joined to each other: a support and the pipe it was placed on (PLANTSUPPORT).</summary>
     Public Class ConnectionManager
+        Friend Shared ReadOnly Connections As New List(Of Connection)
         Public Function GetConnections(id As ObjectId) As ConnectionCollection
-            Return New ConnectionCollection()
+            Dim found As New ConnectionCollection()
+            For Each c In Connections.Where(Function(x) x.ObjectId1 = id OrElse x.ObjectId2 = id)
+                found.Add(c)
+            Next
+            Return found
         End Function
     End Class
 

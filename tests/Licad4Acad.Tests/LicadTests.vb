@@ -31,7 +31,7 @@ Public Class LicadTests
         Return output
     End Function
 
-    ''' <summary>The support references in model space: handle, block name, xdata strings, world positions of its parts.</summary>
+    ''' <summary>The support references in model space: handle, block name, xdata values, world positions of its parts.</summary>
     Private Function Supports(host As AcadHost.HostSession) As List(Of Tuple(Of Long, String, String(), String()))
         Dim found As New List(Of Tuple(Of Long, String, String(), String()))
         Using tr As Transaction = host.Database.TransactionManager.StartTransaction()
@@ -41,7 +41,7 @@ Public Class LicadTests
                 If br Is Nothing OrElse br.XData Is Nothing Then Continue For
                 Dim parts = DirectCast(tr.GetObject(br.BlockTableRecord, OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId)() _
                     .Select(Function(p) Pt(DirectCast(tr.GetObject(p, OpenMode.ForRead), BlockReference).Position.TransformBy(br.BlockTransform)))
-                found.Add(Tuple.Create(id.Handle, br.Name, br.XData.AsArray().Skip(1).Select(Function(v) CStr(v.Value)).ToArray(), parts.ToArray()))
+                found.Add(Tuple.Create(id.Handle, br.Name, br.XData.AsArray().Skip(1).Select(Function(v) If(TypeOf v.Value Is Point3d, Pt(v.Value), CStr(v.Value))).ToArray(), parts.ToArray()))
             Next
         End Using
         Return found
@@ -57,7 +57,7 @@ Public Class LicadTests
         Try
             Run(host, "L4AL10LICAD1", "1000,2000,3000", "1000,2000,4500")
             Dim s = Supports(host).Single()
-            Assert.Equal({"LICAD_OLE", "Hangermark", s.Item2}, s.Item3)
+            Assert.Equal({"LICAD_OLE", "Hangermark", s.Item2, "PipeCenter", "1000,2000,3000", "ConPt1", "1000,2000,4500"}, s.Item3)
             Assert.Equal({"1010,2020,4400", "970,2000,3000"}, s.Item4)
             Assert.Equal("ConfigurationNumber 13", IO.File.ReadAllLines(Stored(s.Item2))(0))
         Finally

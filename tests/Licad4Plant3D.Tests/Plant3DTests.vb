@@ -1,10 +1,12 @@
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.ProcessPower.PnP3dObjects
 Imports Res = DRALAVIK.Licad4Plant3D.My.Resources.Resources
 
 ''' <summary>
 ''' The Plant 3D plug-in in the host with the Plant 3D stand-in: its start, the project check of its commands, a support
-''' on a picked pipe (L4PL10LICAD1) and the L3D import in a project drawing.
+''' on a picked pipe (L4PL10LICAD1), such a support turned into a Plant support (PLANTSUPPORT) that LICAD redesigns and ERASE
+''' deletes, and the L3D import in a project drawing.
 ''' </summary>
 Public Class Plant3DTests
 
@@ -29,11 +31,42 @@ Public Class Plant3DTests
         Return DirectCast(tr.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForRead), BlockTableRecord)
     End Function
 
-    ''' <summary>The block references in model space as "name x,y,z", and the world positions of their parts.</summary>
+    ''' <summary>The hex handle of the one entity of that type in model space.</summary>
+    Private Shared Function HandleOf(Of T As Entity)(host As AcadHost.HostSession) As String
+        Using tr As Transaction = host.Database.TransactionManager.StartTransaction()
+            Return ModelSpace(host, tr).Cast(Of ObjectId)().Single(Function(id) TypeOf tr.GetObject(id, OpenMode.ForRead) Is T).Handle.ToString("X")
+        End Using
+    End Function
+
+    ''' <summary>Loads the plug-in with LICAD's part list and its catalogue row; the project drawing holds a pipe and names
+    ''' the LICAD project folder.</summary>
+    Private Function StartOnPipe() As AcadHost.HostSession
+        Dim partList = IO.Path.Combine(TestHost.SettingsHome, "plant-partlist.txt")
+        IO.File.WriteAllLines(partList, {"PartNo X Y Z", "620001 0 0 100"})
+        Environment.SetEnvironmentVariable("LICAD_STANDIN_PARTLIST", partList)
+        TestCatalog.Clear("TYP62")
+        TestCatalog.Insert("TYP62", "TypNr", "620001", "a", 20, "B", 100, "x", 20)
+        Dim host = Start()
+        Run(host, "PLANTPROJECT", ProjectDir, "PLANTDWG", "PIPE", "0,0,3000", "10000,0,3000", "200", "DWGPROPS", "DRALAVIK_LICAD_V10_PRJ_DIR", ProjectDir)
+        Return host
+    End Function
+
+    ''' <summary>A support designed on the pipe (building point 1500 above it) and made a Plant support of that class; returns
+    ''' its hanger mark.</summary>
+    Private Shared Function PlantSupport(host As AcadHost.HostSession, supportClass As String) As String
+        Run(host, "L4PL10LICAD1", HandleOf(Of Pipe)(host), "4000,500,3100", "4000,0,4500")
+        Dim mark = Blocks(host)(0).Split(" "c)(0)
+        Run(host, "PLANTSUPPORT", HandleOf(Of BlockReference)(host), HandleOf(Of Pipe)(host), supportClass)
+        Return mark
+    End Function
+
+    ''' <summary>The block references in model space as "name x,y,z", and the world positions of their parts; a Plant support
+    ''' as its class.</summary>
     Private Shared Function Blocks(host As AcadHost.HostSession) As List(Of String)
         Dim found As New List(Of String)
         Using tr As Transaction = host.Database.TransactionManager.StartTransaction()
             For Each id As ObjectId In ModelSpace(host, tr)
+                If TypeOf tr.GetObject(id, OpenMode.ForRead) Is Support Then found.Add(tr.GetObject(id, OpenMode.ForRead).GetType().Name)
                 Dim br = TryCast(tr.GetObject(id, OpenMode.ForRead), BlockReference)
                 If br Is Nothing Then Continue For
                 found.Add(br.Name & " " & Pt(br.Position))
@@ -75,26 +108,71 @@ Public Class Plant3DTests
 
     <Fact>
     Public Sub Licad1OnAPickedPipeSendsItsDiameterAndPutsTheSupportOnItsCentreLine()
-        Dim partList = IO.Path.Combine(TestHost.SettingsHome, "plant-partlist.txt")
-        IO.File.WriteAllLines(partList, {"PartNo X Y Z", "620001 0 0 100"})
-        Environment.SetEnvironmentVariable("LICAD_STANDIN_PARTLIST", partList)
-        TestCatalog.Clear("TYP62")
-        TestCatalog.Insert("TYP62", "TypNr", "620001", "a", 20, "B", 100, "x", 20)
-        Dim host = Start()
+        Dim host = StartOnPipe()
         Try
-            host.Database.SetCustomProperty("DRALAVIK_LICAD_V10_PRJ_DIR", ProjectDir)
-            Run(host, "PLANTPROJECT", ProjectDir, "PLANTDWG", "PIPE", "0,0,3000", "10000,0,3000", "200")
-            Dim pipe As ObjectId
-            Using tr As Transaction = host.Database.TransactionManager.StartTransaction()
-                pipe = ModelSpace(host, tr).Cast(Of ObjectId)().Single()
-            End Using
             ' The picked point lies beside the pipe: the support sits on the pipe's axis below the building point.
-            Run(host, "L4PL10LICAD1", pipe.Handle.ToString("X"), "4000,500,3100", "4000,0,4500")
+            Run(host, "L4PL10LICAD1", HandleOf(Of Pipe)(host), "4000,500,3100", "4000,0,4500")
             Dim found = Blocks(host)
             Dim mark = found(0).Split(" "c)(0)
             Assert.StartsWith("Licad4Plant3D_", mark)
             Assert.Equal({mark & " 4000,0,3000", "  4000,0,4400"}, found)
             Assert.Equal({"ConfigurationNumber 13", "PipeDiameter 200"}, IO.File.ReadAllLines(IO.Path.Combine(ProjectDir, mark & ".support.txt")).Take(2))
+        Finally
+            host.Finish()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ModRedesignsTheDralavikSupportInItsPlace()
+        Dim host = StartOnPipe()
+        Try
+            Dim mark = PlantSupport(host, "DRALAVIK_Support")
+            Dim output = Run(host, "L4PL10LICADmod", HandleOf(Of Support)(host), HandleOf(Of Pipe)(host), "Yes", "6000,0,3000")
+            Assert.Equal({mark & " 6000,0,3000", "  6000,0,5900"}, Blocks(host))
+            Assert.DoesNotContain("Block with Name", output)
+        Finally
+            host.Finish()
+        End Try
+    End Sub
+
+    ''' <summary>"Yes" runs the jigs on the support's pipe; "No" sends LICAD the points stored with the support, with no jig.</summary>
+    <Fact>
+    Public Sub ASelectedSupportGivesItsPipeAndMarkAndOnNoItsStoredPoints()
+        Dim host = StartOnPipe()
+        Try
+            Dim mark = PlantSupport(host, "DRALAVIK_Support")
+            Run(host, "SELECT", HandleOf(Of Support)(host), "L4PL10LICAD1", "Yes", "6000,0,3000", "6000,0,5000")
+            Assert.Equal({mark & " 6000,0,3000", "  6000,0,4900"}, Blocks(host))
+            Run(host, "PLANTSUPPORT", HandleOf(Of BlockReference)(host), HandleOf(Of Pipe)(host), "DRALAVIK_Support")
+            Run(host, "SELECT", HandleOf(Of Support)(host), "L4PL10LICAD1", "No")
+            Assert.Equal({mark & " 6000,0,3000", "  6000,0,4900"}, Blocks(host))
+        Finally
+            host.Finish()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ErasingTheDralavikSupportDeletesItInTheLicadProject()
+        Dim host = StartOnPipe()
+        Try
+            Dim stored = IO.Path.Combine(ProjectDir, PlantSupport(host, "DRALAVIK_Support") & ".support.txt")
+            Assert.True(IO.File.Exists(stored))
+            Assert.Contains(Res.SupportDeletedInLICAD, Run(host, "ERASE", HandleOf(Of Support)(host)))
+            Assert.False(IO.File.Exists(stored))
+        Finally
+            host.Finish()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ModRefusesASupportBlockAndASupportOfAnotherClass()
+        Dim host = StartOnPipe()
+        Try
+            Run(host, "L4PL10LICAD1", HandleOf(Of Pipe)(host), "4000,500,3100", "4000,0,4500")
+            Assert.Contains(Res.SelectedObjectIsNotSupportCommandAborted, Run(host, "L4PL10LICADmod", HandleOf(Of BlockReference)(host)))
+            Run(host, "PLANTSUPPORT", HandleOf(Of BlockReference)(host), HandleOf(Of Pipe)(host), "Support")
+            Assert.Contains(Res.SelectedObjectIsNotDRALAVIKSupportCommandAbo, Run(host, "L4PL10LICADmod", HandleOf(Of Support)(host)))
+            Assert.Equal({"Support"}, Blocks(host))
         Finally
             host.Finish()
         End Try
