@@ -161,6 +161,32 @@ Public Class SettingsAndPartTests
         End Try
     End Sub
 
+    ''' <summary>The allowed range beside each dimension box (type 30: blocking position and E, type 65: L) is as high as
+    ''' its line, so that it is drawn.</summary>
+    <Fact>
+    Public Sub RangeBesideEachDimensionBoxIsAsHighAsItsLine()
+        InsertCatalogue()
+        TestCatalog.Clear("TYP30")
+        TestCatalog.Insert("DralavikTypes", "ID", 4, "TypSchluessel", "TYPE30", "TabName", "TYP30", "ManSelAllowed", 1, "BlockPos", 1, "Edim", 1)
+        TestCatalog.Insert("TYP30", "TypNr", "300012", "Emin", 150.0, "Emax", 400.0)
+        Dim host = TestHost.Start()
+        Try
+            host.Execute("L4AL10PART")
+            Dim dlg = OpenForm(Of InsPartManDialog)()
+            Dim shown As New List(Of String)
+            For Each type In {"TYPE30", "TYPE65, 66 & 67"}
+                dlg.cbType.SelectedIndex = dlg.cbType.FindStringExact(type)
+                For Each info In {dlg.lBlockPosInfo, dlg.lEdimInfo, dlg.lLdimInfo}.Where(Function(l) l.Visible)
+                    shown.Add(info.Text)
+                    Assert.True(info.Height >= info.PreferredHeight, info.Name & ": " & info.Height & " < " & info.PreferredHeight)
+                Next
+            Next
+            Assert.Equal({"( 0 .. 0)", "( 150 .. 400)", "( 1200 .. 1200)"}, shown)
+        Finally
+            host.Finish()
+        End Try
+    End Sub
+
     ' ---- helpers ----
 
     Private Shared ReadOnly Property SettingsFile As String
