@@ -482,9 +482,9 @@ TheErrorHandler:
                 Using dbDataAdapter As DbDataAdapter = DimDataDb.CreateDataAdapter(dbCommand)
                     objDataTable = New DataTable
                     dbDataAdapter.Fill(objDataTable)
-                    cbType.DataSource = objDataTable
                     cbType.DisplayMember = "TypSchluessel"
                     cbType.ValueMember = "ID"
+                    cbType.DataSource = objDataTable
                 End Using
             End Using
             DimChanging = False

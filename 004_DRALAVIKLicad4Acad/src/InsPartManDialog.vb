@@ -554,11 +554,11 @@ Public Class InsPartManDialog
                 End If
             End Try
 
-            cbType.DataSource = objDataTable
             ' cbType.Text therefore shows TypSchluessel, the value compared against "TYPE25",
-            ' "TYPE27.9.." and the picture keys.
+            ' "TYPE27.9.." and the picture keys, already for the first type the data source selects.
             cbType.DisplayMember = "TypSchluessel"
             cbType.ValueMember = "ID"
+            cbType.DataSource = objDataTable
             DimChanging = False
 
             insertPartManual = True

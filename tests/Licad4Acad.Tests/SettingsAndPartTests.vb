@@ -162,16 +162,17 @@ Public Class SettingsAndPartTests
     End Sub
 
     ''' <summary>The allowed range beside each dimension box (type 30: blocking position and E, type 65: L) is as high as
-    ''' its line, so that it is drawn.</summary>
+    ''' its line, so that it is drawn. The dialog opens on type 30, the first type, whose E range has its own columns.</summary>
     <Fact>
     Public Sub RangeBesideEachDimensionBoxIsAsHighAsItsLine()
         InsertCatalogue()
-        TestCatalog.Clear("TYP30")
+        TestCatalog.Clear("DralavikTypes") : TestCatalog.Clear("TYP30")
         TestCatalog.Insert("DralavikTypes", "ID", 4, "TypSchluessel", "TYPE30", "TabName", "TYP30", "ManSelAllowed", 1, "BlockPos", 1, "Edim", 1)
+        TestCatalog.Insert("DralavikTypes", "ID", 2, "TypSchluessel", "TYPE65, 66 & 67", "TabName", "TYP65", "ManSelAllowed", 1, "Ldim", 1)
         TestCatalog.Insert("TYP30", "TypNr", "300012", "Emin", 150.0, "Emax", 400.0)
         Dim host = TestHost.Start()
         Try
-            host.Execute("L4AL10PART")
+            Assert.Empty(TestHost.AnswerBoxes(Sub() host.Execute("L4AL10PART")))
             Dim dlg = OpenForm(Of InsPartManDialog)()
             Dim shown As New List(Of String)
             For Each type In {"TYPE30", "TYPE65, 66 & 67"}
