@@ -97,9 +97,6 @@ Namespace Autodesk.ProcessPower.PnP3dObjects
                 m_SymbolId = value
             End Set
         End Property
-        Public Overrides Sub TransformBy(m As Matrix3d)
-            Transform = m * Transform
-        End Sub
         Friend Overrides Function ListText() As String
             Dim symbol As BlockTableRecord = TryCast(SymbolId.Target, BlockTableRecord)
             Return "  symbol=" & If(symbol Is Nothing, "", symbol.Name) & "  position=" & HostLink.Pt(Point3d.Origin.TransformBy(Transform))
