@@ -73,6 +73,7 @@ Class AdminCheck
     End Enum
 
     Private Const TOKEN_QUERY As UInteger = &H8
+    Private Const ERROR_NOT_ALL_ASSIGNED As Integer = 1300
     ''' <summary>
     ''' The elevation type comes back as a 32-bit integer, so a 4-byte buffer holds it.
     ''' </summary>
@@ -196,6 +197,7 @@ Class AdminCheck
                 ' OpenProcessToken is used.
                 OpenProcessToken(GetCurrentProcess(), TOKEN_QUERY, hTok)
                 GetTokenInformation(hTok, TOKEN_INFO_CLASS.TokenElevationType, pTET, INT_SIZE, dwSize)
+                CloseHandle(hTok)
 
                 ' A value of 2 (Full) or 3 (Limited) means UAC split the token, so elevation is
                 ' possible; 1 (Default) gives False.
@@ -294,6 +296,10 @@ Class AdminCheck
                 lastError = Marshal.GetLastWin32Error()
 
                 Throw New Win32Exception(lastError, "AdjustTokenPrivileges failed with error " & lastError.ToString() & ".")
+            End If
+            lastError = Marshal.GetLastWin32Error()
+            If EnablePrivilege AndAlso lastError = ERROR_NOT_ALL_ASSIGNED Then
+                Throw New Win32Exception(lastError, "AdjustTokenPrivileges did not assign the privilege, error " & lastError.ToString() & ".")
             End If
         Finally
             Call CloseHandle(tokenHandle)
