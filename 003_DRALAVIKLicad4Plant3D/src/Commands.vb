@@ -162,8 +162,10 @@ Public Class Commands
 
         ' Now execute the import l3d file content code part.
         Try
-            ' This overload does not accept spaces, so a space or Enter ends the input.
-            Dim prDStLit As PromptResult = Core.Application.DocumentManager.MdiActiveDocument.Editor.GetString(My.Resources.EnterCompleteL3DFilePath)
+            ' Spaces are accepted in the path, so only Enter ends the input.
+            Dim psoL3D As New PromptStringOptions(My.Resources.EnterCompleteL3DFilePath)
+            psoL3D.AllowSpaces = True
+            Dim prDStLit As PromptResult = Core.Application.DocumentManager.MdiActiveDocument.Editor.GetString(psoL3D)
             ' Escape or any other non-OK status cancels without importing.
             If prDStLit.Status <> PromptStatus.OK Then
                 Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbNewLine & String.Format(My.Resources.X0CommandCanceled, CMD_L3D_IMPORT_NO_GUI) & vbNewLine)

@@ -182,7 +182,7 @@ Public Class Plant3DTests
     Public Sub TypedL3dPathImportsTheSupportInAProjectDrawing()
         TestCatalog.Clear("TYP62")
         TestCatalog.Insert("TYP62", "TypNr", "621234", "a", 12, "B", 100, "x", 20)
-        Dim file = IO.Path.Combine(ProjectDir, "HM-002.l3d")
+        Dim file = IO.Path.Combine(ProjectDir, "HM 002.l3d")
         IO.File.WriteAllLines(file, {
             "Height B-EG B-DB X-Coordinate    Angle   Y-Coordinate    Angle   Z-Coordinate    Angle   Hanger-mark",
             "6000 800 800 10000 0 5000 0 3000 0 HM-002",
