@@ -141,6 +141,8 @@ Friend Class AdminCheck
         Catch exc As Exception
             ' Something went wrong, so assume not
             Return False
+        Finally
+            If hToken <> IntPtr.Zero Then CloseHandle(hToken)
         End Try
     End Function
 
@@ -198,6 +200,12 @@ Friend Class AdminCheck
                 'set the last error
                 LastError = Marshal.GetLastWin32Error()
                 Throw New Win32Exception(LastError, "AdjustTokenPrivileges failed with error " + LastError.ToString() + ".")
+            Else
+                ' 1300 means the token does not hold the privilege, so it was not enabled.
+                LastError = Marshal.GetLastWin32Error()
+                If EnablePrivilege AndAlso LastError = 1300 Then
+                    Throw New Win32Exception(LastError, "AdjustTokenPrivileges failed with error " + LastError.ToString() + ".")
+                End If
             End If
         Finally
             CloseHandle(currentProcess)
