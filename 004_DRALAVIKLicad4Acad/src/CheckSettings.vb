@@ -21,7 +21,7 @@ Public Class CheckSettings
 		If acDoc <> Nothing Then
 			Dim HasLayer As Boolean = False
 			' Start a transaction in the Document's database 
-			Using acDb = acDoc.Database
+			Dim acDb As Database = acDoc.Database
 
 				Using acTrans = acDb.TransactionManager.StartTransaction
 					' Open the Layer table for read 
@@ -37,7 +37,6 @@ Public Class CheckSettings
 						If My.LicadAcadPlugInSettings.Layer_Support.ToUpper = acLyrTblRec.Name.ToUpper Then HasLayer = True : Exit For
 					Next
 				End Using
-			End Using
 			If HasLayer = False Then
 				If OnlyInfo Then
 					acDoc.Editor.WriteMessage(vbNewLine & My.Resources.Resources.Licad4AcadSelectedLayerForDRALAVIKSupportsNo)
