@@ -70,10 +70,14 @@ Public Class CommandEventManager
 		Try
 			If e.GlobalCommandName.ToUpper.Equals("ERASE") Then
 				' Each string value is passed to LICAD.DelSupport. Exceptions of the Autodesk
-				' type are swallowed without logging.
+				' type are logged and the remaining supports are still processed.
 				For Each t As KeyValuePair(Of ObjectId, String) In s
 					' delete support
-					LICAD.DelSupport(t.Value)
+					Try
+						LICAD.DelSupport(t.Value)
+					Catch ex As Autodesk.AutoCAD.Runtime.Exception
+						LogAndPrint(ex)
+					End Try
 				Next
 			End If
 		Catch ex As Autodesk.AutoCAD.Runtime.Exception
