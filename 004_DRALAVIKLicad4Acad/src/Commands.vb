@@ -141,8 +141,8 @@ Public Class Commands
 
         If IsDwgOk4PlugIn() Then
             Try
-                ' This overload does not accept spaces, so a space ends the entry like Enter.
-                Dim resDlg As PromptResult = Application.DocumentManager.MdiActiveDocument.Editor.GetString(My.Resources.EnterCompleteL3DFilePath)
+                ' Spaces are accepted, so only Enter ends the entry.
+                Dim resDlg As PromptResult = Application.DocumentManager.MdiActiveDocument.Editor.GetString(New PromptStringOptions(My.Resources.EnterCompleteL3DFilePath) With {.AllowSpaces = True})
                 ' Cancel or any other non-OK status ends the command with a message. An empty
                 ' entry still comes back OK and is passed on as is.
                 If resDlg.Status <> PromptStatus.OK Then

@@ -120,6 +120,14 @@ Namespace Autodesk.AutoCAD.EditorInput
         End Sub
     End Class
 
+    Public Class PromptStringOptions
+        Inherits PromptOptions
+        Public Property AllowSpaces As Boolean
+        Public Sub New(message As String)
+            MyBase.New(message)
+        End Sub
+    End Class
+
     Public Class JigPromptOptions
         Inherits PromptOptions
         Public Property UserInputControls As UserInputControls
@@ -338,9 +346,14 @@ Namespace Autodesk.AutoCAD.EditorInput
 
         ''' <summary>The answer ends at its first space (spaces not allowed).</summary>
         Public Function GetString(message As String) As PromptResult
-            Dim line As String = Ask(message, Nothing)
+            Return GetString(New PromptStringOptions(message))
+        End Function
+
+        ''' <summary>With AllowSpaces the whole line is the answer; else it ends at its first space.</summary>
+        Public Function GetString(options As PromptStringOptions) As PromptResult
+            Dim line As String = Ask(options.Message, Nothing)
             If line = HostLink.CancelWord Then Return New PromptResult(PromptStatus.Cancel, "")
-            Dim sp As Integer = line.IndexOf(" "c)
+            Dim sp As Integer = If(options.AllowSpaces, -1, line.IndexOf(" "c))
             Return New PromptResult(PromptStatus.OK, If(sp < 0, line, line.Substring(0, sp)))
         End Function
 

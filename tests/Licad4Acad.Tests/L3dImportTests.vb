@@ -71,7 +71,7 @@ Public Class L3dImportTests
         Try
             host.Execute("LAYER", "SUPPORTS", "LAYER", "MARKS")
             Settings.Layer_Support = "SUPPORTS" : Settings.Layer_Hangermark = "MARKS" : Settings.HangermarkVisible = True
-            Dim boxes = TestHost.AnswerBoxes(Sub() host.Execute("-L4AL10L3DIMP", WriteL3d("HM-001.l3d", "HM-001")))
+            Dim boxes = TestHost.AnswerBoxes(Sub() host.Execute("-L4AL10L3DIMP", WriteL3d("HM 001.l3d", "HM-001")))
             Assert.Empty(boxes)
             Read(host, Function(tr, bt)
                            Dim refs = Members(tr, bt, BlockTableRecord.ModelSpace).Cast(Of BlockReference)().ToList()
@@ -125,10 +125,8 @@ Public Class L3dImportTests
                 bt.Add(plain) : tr.AddNewlyCreatedDBObject(plain, True)
                 tr.Commit()
             End Using
-            ' The typed path ends at its first space, so ".../HM" is looked for and does not exist: no message.
-            Dim spaced = WriteL3d("HM 002.l3d", "HM-002")
             Dim boxes = TestHost.AnswerBoxes(Sub() host.Execute("-L4AL10L3DIMP", WriteL3d("HM-003.l3d", "HM-003", False),
-                                                                "-L4AL10L3DIMP", spaced, "-L4AL10L3DIMP", WriteL3d("PLAIN.l3d", "PLAIN")))
+                                                                "-L4AL10L3DIMP", WriteL3d("PLAIN.l3d", "PLAIN")))
             Assert.Equal(2, boxes.Count)
             Assert.Contains("No parts found. Aborting L3D file processing.", boxes(0))
             Assert.Contains("Support PLAIN not imported: a Block named PLAIN already exists and is not a DRALAVIK support.", boxes(1))
