@@ -128,6 +128,11 @@ Public MustInherit Class CustomClass_Licad4AcadAppExt
 			Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbCrLf & My.Resources.ErrorDuringPlugInInitialization2 & vbCrLf)
 			Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbCrLf & My.Resources.LoadingAborted & vbCrLf)
 
+            If (DocEventMgr IsNot Nothing) Then
+                DocEventMgr.DisableEventHandling()
+                DocEventMgr = Nothing
+            End If
+
             ' Rethrown so the host sees the load as failed.
             Throw ex
         End Try
