@@ -408,7 +408,7 @@ Partial Module GlobalDbVar
         ''' <remarks>New attributes Jan 2017; Add further attributes instantly needed</remarks>
         Public Function LiDB_GetType45(ByVal strArtNo As String, ByVal CurrentLdim As Double) As TypeStructs.TYPE45
             LiDB_GetType45 = Nothing
-            Dim strSQL As String = strSqlSelect(strArtNo) & " and ( (L*1) >= " & CurrentLdim & ") order by L"
+            Dim strSQL As String = strSqlSelect(strArtNo) & " and ( (L*1) >= " & CurrentLdim.ToString(System.Globalization.CultureInfo.InvariantCulture) & ") order by L"
             Using cmd As DbCommand = CreateDbCommandObject(strSQL)
                 Using myReader As DbDataReader = CreateDbDataReader(cmd)
                     If (myReader.Read()) Then
