@@ -164,6 +164,7 @@ Module Draw3Dobjects
 
 
         If Math.Abs(L) < 0.001 Then
+            plaZylinder.Dispose()
             Return Nothing
         End If
 
