@@ -629,6 +629,7 @@ TheErrorHandler:
             Me.Hide()
             wasVisible = True
         End If 'Variablen Initialisieren (Ist wegen typ77 nötig da diese 2 Funktionen aufgerufen werden)
+        Try
         dPSX77 = New Double() {0, 0, 0}
         myPoint.x = 0
         myPoint.y = 0
@@ -662,7 +663,9 @@ TheErrorHandler:
         Else
             BlockGroup_Utils.AddEntityToModelSpace(db, partSolid, myPoint.x, myPoint.y, myPoint.z)
         End If
-        If wasVisible = True Then Me.Show()
+        Finally
+            If wasVisible = True Then Me.Show()
+        End Try
     End Sub
     Private Sub btnCreate_DWGs_Click(sender As Object, e As EventArgs) Handles btnCreate_DWGs.Click
         Dim iPart As Integer, iType As Integer
@@ -899,6 +902,7 @@ TheErrorHandler:
                                             LogAndPrint(">>>>>>>>>>>>> Error for type : " + cbArtNo.Text + vbCr + CStr(Err.Number) + " : " + Err.Description + " <<<<<<<<<<<<<<<<<<<<<<<<<")
                                             LogAndPrint("    iType = " + CStr(iType))
                                             LogAndPrint("    iPart = " + CStr(iPart))
+                                            doc2.CloseAndDiscard()
                                         End Try
                                     End Using
                                 End Using
