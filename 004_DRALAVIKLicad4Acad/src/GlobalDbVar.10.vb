@@ -24,7 +24,7 @@ Partial Module GlobalDbVar
             Dim gvar As New TypeStructs.TYPE79_34_39
             ' Sorting by L ascending is what makes the single Read below return the shortest
             ' fitting length. Without the order, any qualifying row could come first.
-            Dim strSQL As String = strSqlSelect(strArtNo) & " and ((L*1) >= " & CurrentLdim & ") order by L"
+            Dim strSQL As String = strSqlSelect(strArtNo) & " and ((L*1) >= " & CurrentLdim.ToString(System.Globalization.CultureInfo.InvariantCulture) & ") order by L"
             Using tmpCommand As DbCommand = CreateDbCommandObject(strSQL)
                 Using dataReader As DbDataReader = CreateDbDataReader(tmpCommand)
                     If dataReader.Read Then
