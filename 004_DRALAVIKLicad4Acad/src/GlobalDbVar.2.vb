@@ -61,31 +61,31 @@ Partial Module GlobalDbVar
                     SelStr += ", " + SqlRound("(min(Lmax) / 3)") + " as L_min,  " + SqlRound("max(Lmax)") + " as L_max"
                     ' L_min is one third of the smallest Lmax. For example, Lmax values of 600 and
                     ' 900 give L_min 200 and L_max 900 before rounding.
-                    LeftPart = "where Lmax >= " & Ldim
+                    LeftPart = "where Lmax >= " & Ldim.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 ElseIf strLiType = "TYPE79..11" Then
                     SelStr += ", " + SqlRound("(min(Lmax) / 3)") + " as L_min,  " + SqlRound("max(Lmax)") + " as L_max"
-                    LeftPart = "where Lmax >= " & Ldim
+                    LeftPart = "where Lmax >= " & Ldim.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 ElseIf strLiType = "TYPE79..[12]7" Then
                     SelStr += ", " + SqlRound("(min(Lmax) / 3)") + " as L_min,  " + SqlRound("max(Lmax)") + " as L_max"
-                    LeftPart = "where Lmax >= " & Ldim
+                    LeftPart = "where Lmax >= " & Ldim.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 ElseIf strLiType = "TYPE79..19" Then
                     SelStr += ", " + SqlRound("(min(Lmax) / 3)") + " as L_min,  " + SqlRound("max(Lmax)") + " as L_max"
-                    LeftPart = "where Lmax >= " & Ldim
+                    LeftPart = "where Lmax >= " & Ldim.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 ElseIf strLiType = "TYPE79..37" Then
                     SelStr += ", " + SqlRound(" (min(Lmax) / 3)") + " as L_min, " + SqlRound("max(Lmax)") + " as L_max"
-                    LeftPart = "where Lmax >= " & Ldim
+                    LeftPart = "where Lmax >= " & Ldim.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 ElseIf strLiType = "TYPE79..3[49]" Then
                     SelStr += ", " + SqlRound(" (min(L) / 3)") + " as L_min,  " + SqlRound("max(L)") + " as L_max"
-                    LeftPart = "where L >= " & Ldim
+                    LeftPart = "where L >= " & Ldim.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 ElseIf strLiType = "TYPE20.9.." Then
                     SelStr += ",  " + SqlRound("min(L_min)") + "as L_min,  " + SqlRound(" max(L_max)") + " as L_max"
-                    LeftPart = "where L_max >= " & Ldim
+                    LeftPart = "where L_max >= " & Ldim.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 ElseIf strLiType = "TYPE27.9.." Then
                     SelStr += ",  " + SqlRound("min(Lmin)") + " as L_min,  " + SqlRound("max(Lmax)") + " as L_max"
-                    LeftPart = "where Lmax >= " & Ldim
+                    LeftPart = "where Lmax >= " & Ldim.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 ElseIf strLiType = "TYPE33" Then
                     SelStr += ",  " + SqlRound("min(Lmin)") + " as L_min, " + SqlRound(" max(Lmax)") + " as L_max"
-                    LeftPart = "where Lmax >= " & Ldim
+                    LeftPart = "where Lmax >= " & Ldim.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 ElseIf strLiType = "TYPE65, 66 & 67" Then
                     ' Type numbers starting with 65 use min(L). Otherwise the fourth character
                     ' decides: 1 gives min(L), 2 gives min(L / 3), 0 gives a flat 500, and
@@ -105,10 +105,10 @@ Partial Module GlobalDbVar
              min(L - 499)
         End
 End)") + " as L_min,  " + SqlRound("max(L)") + " as L_max"
-                    LeftPart = "where L >= " & Ldim
+                    LeftPart = "where L >= " & Ldim.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 Else
                     SelStr += ",  " + SqlRound("min(L)") + " as L_min,  " + SqlRound("max(L)") + " as L_max"
-                    LeftPart = "where L >= " & Ldim
+                    LeftPart = "where L >= " & Ldim.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 End If
 
                 ' Every branch except TYPE34 selects min/max aggregates, which need TypNr grouped.
@@ -116,9 +116,15 @@ End)") + " as L_min,  " + SqlRound("max(L)") + " as L_max"
                 If strLiType <> "TYPE34" Then
                     RightPart = "GROUP BY TypNr"
                     If HasEdim = True Then
-                        ' E is selected without an aggregate, so it must be in the GROUP BY as
-                        ' well.
-                        RightPart += ", E"
+                        ' The E columns are selected without an aggregate, so they must be in the
+                        ' GROUP BY as well.
+                        If strLiType = "TYPE30" Or strLiType = "TYPE39" _
+                         Or strLiType = "TYPE58...[12]" Or strLiType = "TYPE58...[3456]" _
+                         Or strLiType = "TYPE29..2." Then
+                            RightPart += ", Emin, Emax"
+                        Else
+                            RightPart += ", E"
+                        End If
                     End If
                 End If
             End If
@@ -131,9 +137,9 @@ End)") + " as L_min,  " + SqlRound("max(L)") + " as L_max"
             ' ends the loop after the last name.
             Do While strTabNames(j) <> ""
                 If strSELECT = "" Then
-                    strSELECT = strSELECT & Command & " from " & strTabNames(j)
+                    strSELECT = strSELECT & Command & " from " & strTabNames(j) & " " & LeftPart & " " & RightPart
                 Else
-                    strSELECT = strSELECT & " union " & Command & " from " & strTabNames(j)
+                    strSELECT = strSELECT & " union " & Command & " from " & strTabNames(j) & " " & LeftPart & " " & RightPart
                 End If
                 j = j + 1
             Loop
@@ -144,8 +150,8 @@ End)") + " as L_min,  " + SqlRound("max(L)") + " as L_max"
                 Reihenfolge = "order by 1"
             End If
 
-            ' Left and Right Part of SQL statement
-            strSELECT = strSELECT & " " & LeftPart & " " & RightPart & " " & Reihenfolge
+            ' Order of SQL statement
+            strSELECT = strSELECT & " " & Reihenfolge
 
             ' This flag makes the corrupt-key message appear at most once per call, however many
             ' rows have a null key.
@@ -234,7 +240,11 @@ End)") + " as L_min,  " + SqlRound("max(L)") + " as L_max"
                             End If
                         Loop
 
-                        Return ArrayResult
+                        If intCounter > 0 Then
+                            ReDim Preserve ArrayResult(6, intCounter - 1)
+                            Return ArrayResult
+                        End If
+                        Throw New EPart3DdataDB(String.Format(My.Resources.Resources.FunctionX0SelStrX1ReturnedNoRows, System.Reflection.MethodBase.GetCurrentMethod().Name, Command))
                     Else
                         Dim MethodName As String
                         MethodName = System.Reflection.MethodBase.GetCurrentMethod().Name
