@@ -210,7 +210,7 @@ Partial Module GlobalDbVar
             ' 140 and a width of 110, the 120 row is returned. A width of exactly 120 also returns
             ' 120 because the test is >=. The base select has to end in a condition that can take
             ' the appended " and".
-            Dim strSqlCommand As String = strSqlSelect(strArtNo) & " and ((b_Beam*1) >= " & CStr(CurrentFlangeWidth) & ") order by b_Beam"
+            Dim strSqlCommand As String = strSqlSelect(strArtNo) & " and ((b_Beam*1) >= " & CurrentFlangeWidth.ToString(System.Globalization.CultureInfo.InvariantCulture) & ") order by b_Beam"
             Using objCommand As DbCommand = CreateDbCommandObject(strSqlCommand)
                 Using objReader As DbDataReader = CreateDbDataReader(objCommand)
                     ' No row here means either the article is unknown or every size is narrower
@@ -272,7 +272,7 @@ Partial Module GlobalDbVar
             ' The smallest Lmax that is at least CurrentLdim is used. With Lmax values of 500,
             ' 1000 and 1500 and a length of 800, the 1000 row is returned. A length above 1500
             ' finds no row and raises the not-found error, with the length shown in the SQL.
-            Dim strSqlCommand As String = strSqlSelect(strArtNo) & " and ((Lmax*1) >= " & CStr(CurrentLdim) & ") order by Lmax"
+            Dim strSqlCommand As String = strSqlSelect(strArtNo) & " and ((Lmax*1) >= " & CurrentLdim.ToString(System.Globalization.CultureInfo.InvariantCulture) & ") order by Lmax"
             Using objCommand As DbCommand = CreateDbCommandObject(strSqlCommand)
                 Using objReader As DbDataReader = CreateDbDataReader(objCommand)
                     ' An unknown article and a length beyond the largest Lmax both end up in the
@@ -319,7 +319,7 @@ Partial Module GlobalDbVar
             LiDB_GetType79_15 = CType(Nothing, TypeStructs.TYPE79_15)
             ' Like LiDB_GetType79_11, this picks the smallest Lmax not below CurrentLdim, and a
             ' length beyond the largest Lmax raises the not-found error.
-            Dim strSqlCommand As String = strSqlSelect(strArtNo) & " and ((Lmax*1) >= " & CStr(CurrentLdim) & ") order by Lmax"
+            Dim strSqlCommand As String = strSqlSelect(strArtNo) & " and ((Lmax*1) >= " & CurrentLdim.ToString(System.Globalization.CultureInfo.InvariantCulture) & ") order by Lmax"
             Using objCommand As DbCommand = CreateDbCommandObject(strSqlCommand)
                 Using objReader As DbDataReader = CreateDbDataReader(objCommand)
                     If objReader.Read Then
@@ -369,7 +369,7 @@ Partial Module GlobalDbVar
             LiDB_GetType79_19 = CType(Nothing, TypeStructs.TYPE79_19)
             ' This picks the smallest Lmax not below CurrentLdim. Here Lmax is compared as it
             ' stands, without the *1 used by the sibling lookups.
-            Dim strSqlCommand As String = strSqlSelect(strArtNo) & " and ( Lmax >= " & CStr(CurrentLdim) & ") order by Lmax"
+            Dim strSqlCommand As String = strSqlSelect(strArtNo) & " and ( Lmax >= " & CurrentLdim.ToString(System.Globalization.CultureInfo.InvariantCulture) & ") order by Lmax"
             Using objCommand As DbCommand = CreateDbCommandObject(strSqlCommand)
                 Using objReader As DbDataReader = CreateDbDataReader(objCommand)
                     If objReader.Read Then
@@ -409,7 +409,7 @@ Partial Module GlobalDbVar
             LiDB_GetType79_37 = CType(Nothing, TypeStructs.TYPE79_37)
             ' This picks the smallest Lmax not below CurrentLdim, and a length beyond the largest
             ' Lmax raises the not-found error.
-            Dim strSqlCommand As String = strSqlSelect(strArtNo) & " and ((Lmax*1) >= " & CStr(CurrentLdim) & ") order by Lmax"
+            Dim strSqlCommand As String = strSqlSelect(strArtNo) & " and ((Lmax*1) >= " & CurrentLdim.ToString(System.Globalization.CultureInfo.InvariantCulture) & ") order by Lmax"
             Using objCommand As DbCommand = CreateDbCommandObject(strSqlCommand)
                 Using objReader As DbDataReader = CreateDbDataReader(objCommand)
                     If objReader.Read Then
