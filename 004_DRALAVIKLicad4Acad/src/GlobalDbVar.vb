@@ -56,6 +56,7 @@ Partial Module GlobalDbVar
                 Dbok = 0
             Catch ex As Exception
                 Call ShowExceptionMessage(ex)
+                If Dbok = -2 Or Dbok = -3 Then DBclose()
             End Try
         End Function
 
