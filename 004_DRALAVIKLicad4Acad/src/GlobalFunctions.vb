@@ -35,9 +35,9 @@ Module GlobalFunctions
 
         Try
             ' Finally, append the stack trace
-            Dim sStackTrace As String = Format("StackTrace: '{0}'", Environment.StackTrace)
+            Dim sStackTrace As String = String.Format("StackTrace: '{0}'", Environment.StackTrace)
             sMsg &= vbNewLine & "=================================================================" &
-                    "{0}" & sStackTrace
+                    vbNewLine & sStackTrace
         Catch ex As System.Exception
         End Try
 
