@@ -56,6 +56,7 @@ Public Class InsPartManDialog
     End Sub
 
     Private Sub cbType_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbType.SelectedIndexChanged
+        Dim s As Boolean = DimChanging
         Try
             lBlockPosInfo.Text = ""
             lEdimInfo.Text = ""
@@ -66,7 +67,6 @@ Public Class InsPartManDialog
 
             ' Saved and set so that clearing and filling the dimension textboxes below does not
             ' start the check timer. The previous value is restored on the way out.
-            Dim s As Boolean = DimChanging
             DimChanging = True
 
             i = cbType.SelectedIndex
@@ -138,6 +138,7 @@ Public Class InsPartManDialog
             DimChanging = s
         Catch ex As System.Exception
 
+            DimChanging = s
             ShowExceptionMessage("Error during filling the combobox for part numbers !", ex)
 
         End Try
@@ -147,7 +148,7 @@ Public Class InsPartManDialog
     ''' Closes the connection opened in the Load handler.
     ''' </summary>
     Private Sub InsPartManDialog_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
-        objDataTable.Dispose()
+        If objDataTable IsNot Nothing Then objDataTable.Dispose()
         GlobalDbVar.DimDataDb.DBclose()
     End Sub
 
@@ -842,15 +843,15 @@ Public Class InsPartManDialog
 
         d1 = tbEdim.Text
 
-                If CDbl(tbEdim.Text) < CDbl(mydata_array(3, idx)) Then
-                    tbEdim.Text = CDbl(mydata_array(3, idx))
+                If CDbl(tbEdim.Text) < System.Math.Min(CDbl(mydata_array(3, idx)), CDbl(mydata_array(4, idx))) Then
+                    tbEdim.Text = System.Math.Min(CDbl(mydata_array(3, idx)), CDbl(mydata_array(4, idx)))
                     Beep()
                     MsgBox(My.Resources.Input_value_less_than_allowed_minimum, MsgBoxStyle.Critical)
                 End If
 
                 ' Inverse of the mapping in Check_BlockPos. In an ascending range, E 230 with row
-                ' 3 at 200 gives position 30. Otherwise row 3 is both the lower and the upper
-                ' limit, so E ends at that value and the position becomes 0.
+                ' 3 at 200 gives position 30. Otherwise row 3 is the upper limit and the position
+                ' is the distance of E below it.
                 If CDbl(mydata_array(3, idx)) < CDbl(mydata_array(4, idx)) Then
                     If CDbl(mydata_array(4, idx)) < CDbl(tbEdim.Text) Then
                         tbEdim.Text = CDbl(mydata_array(4, idx))
