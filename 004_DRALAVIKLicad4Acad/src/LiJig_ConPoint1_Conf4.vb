@@ -30,6 +30,7 @@ Public Class LiJig_ConPoint1_Conf4
     ''' </summary>
     Private SamplerCallCounter As Integer = 0
     Private lastpt As Point3d = Point3d.Origin
+    Private m_PrevSampledPt As Point3d = Point3d.Origin
 
     Sub New(ByVal ConfigNo As Integer, ByVal PipeKind As String, ByVal ActiveDoc As Document, _
             ByVal ActiveEditor As Editor, ByVal ActiveDb As Database, _
@@ -188,7 +189,7 @@ Public Class LiJig_ConPoint1_Conf4
             SamplerCallCounter += 1
             ' Print a message
             GlobalFunctions.LogAndPrint("LiJig_ConPoint.Sampler: call counter = " & SamplerCallCounter.ToString & vbCrLf)
-            lastpt = pt2
+            pt2 = m_PrevSampledPt
 
             Dim prompt_res As PromptPointResult
             prompt_res = prompts.AcquirePoint(jigOpt)
@@ -206,13 +207,14 @@ Public Class LiJig_ConPoint1_Conf4
             Else
                 If prompt_res.Status = PromptStatus.OK Then
                     ' Check if the new point has changed
-                    Dim diff As Vector3d = lastpt - pt2
+                    Dim diff As Vector3d = prompt_res.Value - pt2
                     ' And has moved appreciably...
                     ' (we may need to ignore small movements here)
 
                     If diff.Length < 0.001 Then
                         Return SamplerStatus.NoChange
                     End If
+                    m_PrevSampledPt = prompt_res.Value
 
                     ' Set the appropriate Value to Property value
                     Dim p1LocSys As Point3d
@@ -310,6 +312,7 @@ Public Class LiJig_ConPoint2_Conf4
 
     Private SamplerCallCounter As Integer = 0
     Private lastpt As Point3d = Point3d.Origin
+    Private m_PrevSampledPt As Point3d = Point3d.Origin
 
     ' Constructor
     Sub New(ByVal ConfigNo As Integer, ByVal PipeKind As String, ByVal ActiveDoc As Document, _
@@ -452,7 +455,7 @@ Public Class LiJig_ConPoint2_Conf4
             SamplerCallCounter += 1
             ' Print a message
             GlobalFunctions.LogAndPrint("LiJig_ConPoint.Sampler: call counter = " & SamplerCallCounter.ToString & vbCrLf)
-            pt2 = lastpt
+            pt2 = m_PrevSampledPt
 
             Dim prompt_res As PromptPointResult
             prompt_res = prompts.AcquirePoint(jigOpt)
@@ -472,7 +475,7 @@ Public Class LiJig_ConPoint2_Conf4
                 If prompt_res.Status = PromptStatus.OK Then
 
                     ' Check if the new point has changed
-                    Dim diff As Vector3d = lastpt - pt2
+                    Dim diff As Vector3d = prompt_res.Value - pt2
 
                     ' And has moved appreciably...
                     ' (we may need to ignore small movements here)
@@ -482,6 +485,7 @@ Public Class LiJig_ConPoint2_Conf4
                     End If
 
                     ' Set the appropriate Value to Property value
+                    m_PrevSampledPt = prompt_res.Value
                     Dim p2LocSys As Point3d
                     Dim p1LocSys As Point3d
 
