@@ -24,6 +24,7 @@ Public Class LiJig_ConPointBottomCenter
     Private m_max_z As Double
 
     Private SamplerCallCounter As Integer = 0
+    Private m_HasBottomPoint As Boolean = False
 
     Dim lastpt As Point3d = Nothing
 
@@ -61,7 +62,7 @@ Public Class LiJig_ConPointBottomCenter
             ' prompt is cancelled.
             Do
                 res = m_ed.Drag(Me)
-                If res.Status = PromptStatus.OK Then
+                If res.Status = PromptStatus.OK AndAlso m_HasBottomPoint Then
                     jb = True
                 End If
             Loop Until res.Status <> PromptStatus.Keyword
@@ -116,7 +117,7 @@ Public Class LiJig_ConPointBottomCenter
             GlobalFunctions.LogAndPrint("LiJig_ConPoint.Sampler: call counter = " + SamplerCallCounter.ToString + vbCrLf)
 
             ' The previous point must be copied first, because the point monitor updates lastpt
-            ' while AcquirePoint runs. res.Value is never used.
+            ' while AcquirePoint runs. An accepted point then takes res.Value, so typed input counts.
             Dim lastlastpt As Point3d = lastpt
             Dim res As PromptPointResult = prompts.AcquirePoint(jigOpt)
             If res.Status = PromptStatus.Keyword Then
@@ -127,6 +128,7 @@ Public Class LiJig_ConPointBottomCenter
                 End If
                 Return SamplerStatus.OK
             ElseIf res.Status = PromptStatus.OK Then
+                lastpt = res.Value
                 ' Check if the point has changed since the last sampling
                 If (lastlastpt - lastpt).Length < 0.001 Then Return SamplerStatus.NoChange
 
@@ -146,6 +148,7 @@ Public Class LiJig_ConPointBottomCenter
                 Me.m_BottomCenterPoint = New Point3d(Me.m_PipeCenterPoint.X, Me.m_PipeCenterPoint.Y, lastpt.Z)
 
                 Me.m_SupportEdim = Me.m_PipeCenterPoint.Z - Me.m_BottomCenterPoint.Z
+                m_HasBottomPoint = True
 
                 Return SamplerStatus.OK
 
