@@ -399,9 +399,9 @@ Public MustInherit Class LiJig_Template
             colEntsJig.Add(NewLine(Point_07, Point_05, m_TrapezeColor))
 
             ' One rod starts at the bar's top-left corner (Point_05), the other at its
-            ' bottom-right corner (Point_08).
+            ' top-right corner (Point_07).
             colEntsJig.Add(NewLine(Point_05, Point_09, m_RodColor))
-            colEntsJig.Add(NewLine(Point_08, Point_10, m_RodColor))
+            colEntsJig.Add(NewLine(Point_07, Point_10, m_RodColor))
 
 
             Dim pt3Jig As New Point3d(m_PipeCenterPoint.X,
