@@ -70,8 +70,8 @@ Module LiType22
         Line3d(1).y = 0.0  'Bohrungwert
         Line3d(1).z = -Typ22Dims.x - GlobalVars.LiEMass  'Länge
 
-        ' D2 is doubled here, as r is for the roll.
-        externalSolid3d = CType(Draw3Dobjects.PlaZyl(Line3d(0), Line3d(1), Typ22Dims.D2 * 2), Solid3d)
+        ' D2 is already a diameter and is passed as it is.
+        externalSolid3d = CType(Draw3Dobjects.PlaZyl(Line3d(0), Line3d(1), Typ22Dims.D2), Solid3d)
         I22soild3d.BooleanOperation(BooleanOperationType.BoolUnite, externalSolid3d)
         externalSolid3d.Dispose()
         xDataFuncs.AddXdataToLISEGApart(I22soild3d, strLiArtikel, GlobalVars.LiEMass, -99999, -99999)
