@@ -68,7 +68,9 @@ Module LiType34
 		actObj2 = Draw3Dobjects.PlaZyl(WC(0), WC(1), TYPE34.d2)
 		' The clone is united first so that the same cylinder can still be turned 180° and united
 		' as the opposite bore.
-		actObj1.BooleanOperation(BooleanOperationType.BoolUnite, actObj2.Clone)
+		Dim actObjClone As Solid3d = CType(actObj2.Clone, Solid3d)
+		actObj1.BooleanOperation(BooleanOperationType.BoolUnite, actObjClone)
+		actObjClone.Dispose()
 		TransformObjFuncs.RotateObjectAboutZ(actObj2, Math.PI)
 		actObj1.BooleanOperation(BooleanOperationType.BoolUnite, actObj2)
 		actObj2.Dispose()
@@ -141,14 +143,19 @@ Module LiType34
 			'If bracket
 			dEMassOld = LiEMass
 			LiEMass = 0
-			actObjBracket = LiType35.Li35(TYPE34.Bracket)
-			LiEMass = dEMassOld
+			Try
+				actObjBracket = LiType35.Li35(TYPE34.Bracket)
+			Finally
+				LiEMass = dEMassOld
+			End Try
 
 			TransformObjFuncs.RotateObjectAboutX(actObjBracket, Math.PI)
 			' One bracket sits at -width/2; moving it by the full width puts the second at
 			' +width/2.
 			TransformObjFuncs.MoveObject(actObjBracket, 0, -LiBreiteEing / 2, 0)
-			actObj1.BooleanOperation(BooleanOperationType.BoolUnite, actObjBracket.Clone)
+			Dim actObjBracketClone As Solid3d = CType(actObjBracket.Clone, Solid3d)
+			actObj1.BooleanOperation(BooleanOperationType.BoolUnite, actObjBracketClone)
+			actObjBracketClone.Dispose()
 			TransformObjFuncs.MoveObject(actObjBracket, 0, LiBreiteEing, 0)
 			actObj1.BooleanOperation(BooleanOperationType.BoolUnite, actObjBracket)
 			actObjBracket.Dispose()
