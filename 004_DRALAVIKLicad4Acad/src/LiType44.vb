@@ -260,7 +260,7 @@ Friend Module LiType44
         vecCoord(0) = vecCoord(1)
         vecCoord(0).y = -vecCoord(0).y
         vecCoord(1) = vecCoord(0)
-        vecCoord(1).z = DimDaten.f4 - DimDaten.e4
+        vecCoord(1).z = 0 - DimDaten.k1 + DimDaten.U1 - DimDaten.e4 + DimDaten.f4
         edges(3) = Draw2dFuncs.CreateLine(vecCoord(0), vecCoord(1), "X")
         vecCoord(0) = vecCoord(1)
         vecCoord(1).y = vecCoord(1).y + DimDaten.t
