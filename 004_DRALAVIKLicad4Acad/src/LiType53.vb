@@ -412,6 +412,7 @@ Module LiType53
         Dim ObjTyp53_29d As Entity = Draw3Dobjects.PlaZyl(TypeObjekt(0), TypeObjekt(1), Type53_29.c)
         TransformObjFuncs.RotateObjectAboutZ(ObjTyp53_29d, System.Math.PI)
         TransformObjFuncs.MoveObject(ObjTyp53_29d, TypeObjekt(5).x, TypeObjekt(5).y, TypeObjekt(5).z)
+        TransformObjFuncs.RotateObjectAboutZ(ObjTyp53_29d, System.Math.PI)
         TransformObjFuncs.MoveObject(ObjTyp53_29d, Transfervek.x, Transfervek.y, Transfervek.z)
 
         ObjTyp53_19.BooleanOperation(BooleanOperationType.BoolUnite, ObjTyp53_29)
@@ -454,6 +455,7 @@ Module LiType53
         ObjTyp53_29 = Draw3Dobjects.PlaZyl(TypeObjekt(0), TypeObjekt(1), Type53_29.F)
         TransformObjFuncs.RotateObjectAboutZ(ObjTyp53_29, System.Math.PI)
         TransformObjFuncs.MoveObject(ObjTyp53_29, TypeObjekt(5).x, TypeObjekt(5).y, TypeObjekt(5).z)
+        TransformObjFuncs.RotateObjectAboutZ(ObjTyp53_29, System.Math.PI)
         TransformObjFuncs.MoveObject(ObjTyp53_29, Transfervek.x, Transfervek.y, Transfervek.z)
         ObjTyp53_19.BooleanOperation(BooleanOperationType.BoolUnite, ObjTyp53_29)
         ObjTyp53_29.Dispose()
