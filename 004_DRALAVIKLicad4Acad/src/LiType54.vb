@@ -347,7 +347,7 @@ Module LiType54
         Solid0.BooleanOperation(BooleanOperationType.BoolUnite, Solid1)
         Solid1.Dispose()
 
-        strLiArtikel = Left(TempArtikel, 4) & "1" & Mid(strLiArtikel, 6, 1)
+        strLiArtikel = Left(TempArtikel, 4) & "1" & Mid(TempArtikel, 6, 1)
 
         '# Verpressung
         Solid1 = Li_54_19a(strLiArtikel)
