@@ -148,7 +148,7 @@ Module LiType56
         Call TransformObjFuncs.MoveObject(solidKreisabschnitt2, 0, 0, GlobalVars.LiEMass)
         '* Kreisabschnitt 2 mit erstem Kreisabschnitt vereinigen
         solidDeckenschelle.BooleanOperation(BooleanOperationType.BoolUnite, solidKreisabschnitt2)
-        solidKreisabschnitt1.Dispose()
+        solidKreisabschnitt2.Dispose()
 
         '**************************************************
         '* Gewindeloch, entspricht LiDB: 77, anz = 2, z
