@@ -115,7 +115,7 @@ Module LiType57
         '* X-Wert von der Zentrumsachse
         dX = ltypeDeckenschnalle12.t / 2 * Math.Tan(betaP)
         '* Winkel (von oben zentriert) für Polygonvertices
-        dAngle = GlobalVars.LiRohrDM / 2 * Math.Acos(betaP)
+        dAngle = GlobalVars.LiRohrDM / 2 * Math.Cos(betaP)
 
         '* Polygon mit Profil erzeugen
         '*Vertice  0
