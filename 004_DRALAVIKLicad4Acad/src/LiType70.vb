@@ -143,7 +143,7 @@ Module LiType70
         vecPoint(3) = vecPoint(2)
         vecPoint(3).x = -vecPoint(3).x
 
-        objSol = PlaSurProj(4, vecPoint, Type70Dims.H)
+        objSol = PlaSurProj(4, vecPoint, LiEMass)
 
         'XDATA hinzufügen:
         AddXdataToLISEGApart(objSol, strLiArtikel, -99999, -99999, -99999)
