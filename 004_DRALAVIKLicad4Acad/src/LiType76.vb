@@ -96,7 +96,7 @@ Module LiType76
         'Den vereinfachten Profil-Prismenanteil des Innenkörpers der Schelle bauen 
         'Mit Montageoptimierungen erstellen
         '---------------------------------------------------------------------------------------------------
-        vecPoint(0).x = -LiBreiteArtikel / 2 - TypeX.k1
+        vecPoint(0).x = -Breite / 2 - TypeX.k1
         vecPoint(0).y = -Laenge / 2 - TypeX.a2 / 2 - TypeX.k5 / 2
         vecPoint(0).z = 0
         vecPoint(1) = vecPoint(0)
