@@ -471,6 +471,7 @@ Module LiType79
             AddHänger.BooleanOperation(BooleanOperationType.BoolUnite, HängerTeil)
             HängerTeil.Dispose()
         Next U
+        Hänger.Dispose()
         ' Anschlag einfügen
         LiEMass = EAnschlag
         BoVec.y = 0
