@@ -23,6 +23,7 @@ Public Class LiJig_PipeCenter
                    ActiveDoc As Document, ActiveEditor As Editor, ActiveDb As Database, ActiveTrans As Transaction,
                    PipeOid As ObjectId)
         MyBase.New(ConfigNo, "H", ActiveDoc, ActiveEditor, ActiveDb, ActiveTrans)
+        m_PipeOid = PipeOid
         ' When no pipe object is set, the step starts as a horizontal pipe running along X.
         ' This matches the "H" passed to the base constructor.
         If m_PipeOid = CType(Nothing, ObjectId) Then
@@ -428,6 +429,8 @@ Public Class LiJig_ConPointTopCenter
                 m_TopCenterPoint = New Point3d(m_PipeCenterPoint.X, m_PipeCenterPoint.Y, lastpt.Z)
                 m_SupportEdim = m_TopCenterPoint.Z - m_PipeCenterPoint.Z
                 Return SamplerStatus.OK
+            Else
+                Return SamplerStatus.Cancel
             End If
         Catch ex As Exception
             LogAndPrint(ex)
@@ -578,6 +581,8 @@ Public Class LiJig_ConPointTopCenter_Conf5
                 m_TopCenterPoint = New Point3d(m_PipeCenterPoint.X, m_PipeCenterPoint.Y, realbuildpt.Z)
                 m_SupportEdim = m_TopCenterPoint.Z - m_PipeCenterPoint.Z
                 Return SamplerStatus.OK
+            Else
+                Return SamplerStatus.Cancel
             End If
         Catch ex As Exception
             LogAndPrint(ex)
