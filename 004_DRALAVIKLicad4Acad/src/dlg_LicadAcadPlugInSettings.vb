@@ -29,7 +29,7 @@ Public Class dlg_LicadAcadPlugInSettings
         InitializeComponent()
 
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
-        Using db As Database = Application.DocumentManager.MdiActiveDocument.Database
+        Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
             Using acTrans As Transaction = db.TransactionManager.StartTransaction
 
                 ' Layer table is opened for read 
@@ -44,7 +44,6 @@ Public Class dlg_LicadAcadPlugInSettings
                 Next
 
             End Using
-        End Using
 
         ' Every drawing has layer "0", so both lists hold at least one item here.
         cbLayerSupport.SelectedIndex = 0
@@ -105,6 +104,7 @@ Public Class dlg_LicadAcadPlugInSettings
         tbFontHeight.Text = CStr(My.LicadAcadPlugInSettings.HangermarkFontHeight)
         cbPartAsBlock.Checked = My.LicadAcadPlugInSettings.PartAsBlock
         chkbLoggingEanabled.Checked = My.LicadAcadPlugInSettings.LoggingEnabled
+        chkbChangeToModelSpace_CheckedChanged(chkbChangeToModelSpace, EventArgs.Empty)
 
     End Sub
 
