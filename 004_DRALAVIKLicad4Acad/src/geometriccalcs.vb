@@ -69,15 +69,20 @@ Module geometriccalcs
         Gerade_p = -(2 * m + 2 * ((zwischenwert - Math.nmQuadrat(m) + px * m) / (py - n)) * ((px - m) / (py - n)))
         Gerade_q = Math.nmQuadrat(m) - zwischenwert + Math.nmQuadrat((zwischenwert - Math.nmQuadrat(m) + px * m) / (py - n))
 
+        If Math.nmQuadrat(Gerade_p) - (4 * Gerade_q * Gerade_a) < 0 Then
+            calc_schnittpunkte = False
+            Exit Function
+        End If
+
         X1 = (-Gerade_p + Math.nmWurzel(Math.nmQuadrat(Gerade_p) - (4 * Gerade_q * Gerade_a))) / (2 * Gerade_a)
         x2 = (-Gerade_p - Math.nmWurzel(Math.nmQuadrat(Gerade_p) - (4 * Gerade_q * Gerade_a))) / (2 * Gerade_a)
 
-        ' Kreisgleichung y= Wurzel(r² - (x-m)²)+n 
-        Y1 = Math.nmWurzel(zwischenwert - Math.nmQuadrat(X1 - m)) + n
-        ' Both y values take the positive root, so they are never below n.
-        y2 = Math.nmWurzel(zwischenwert - Math.nmQuadrat(x2 - m)) + n
+        ' Gerade: y = (r² - (px-m)(x-m))/(py-n) + n
+        Y1 = (zwischenwert - (px - m) * (X1 - m)) / (py - n) + n
+        ' Both y values come from the line, so they may lie above or below n.
+        y2 = (zwischenwert - (px - m) * (x2 - m)) / (py - n) + n
 
-        ' True is returned for every py other than n. The discriminant is not tested first.
+        ' True is returned for every py other than n with a non-negative discriminant.
         calc_schnittpunkte = True
     End Function
 End Module
