@@ -146,6 +146,7 @@ Friend Class AdminCheck
                 OpenProcessToken(GetCurrentProcess(), TOKEN_QUERY, hToken)
 
                 GetTokenInformation(hToken, TOKEN_INFO_CLASS.TokenElevationType, hTokenInfo, INT_SIZE, tokenInfoMaxSize)
+                CloseHandle(hToken)
 
                 Dim elevationType As TOKEN_ELEVATION_TYPE = CType(Marshal.ReadInt32(hTokenInfo), TOKEN_ELEVATION_TYPE)
 
@@ -194,7 +195,7 @@ Friend Class AdminCheck
         Try
             Dim tokenPrivilege As New LUID_AND_ATTRIBUTES
             tokenPrivilege.Luid = myLuid
-            tokenPrivilege.Attributes = 2                   ' SE_PRIVILEGE_ENABLED
+            tokenPrivilege.Attributes = If(EnablePrivilege, 2UI, 0UI) ' SE_PRIVILEGE_ENABLED or disabled
             Dim tokenPrivileges As New TOKEN_PRIVILEGES
             tokenPrivileges.PrivilegeCount = 1
             tokenPrivileges.Privileges = {tokenPrivilege}
