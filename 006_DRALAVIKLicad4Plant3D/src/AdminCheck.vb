@@ -129,6 +129,8 @@ Friend Class AdminCheck
             GetTokenInformation(tokenHandle, TOKEN_INFO_CLASS.TokenElevationType, handle,
                 INT_SIZE, dummy)
 
+            CloseHandle(tokenHandle)
+
 
             ' Marshall the result and free unmanaged memory
 
@@ -281,6 +283,12 @@ Friend Class AdminCheck
             If Not AdjustTokenPrivileges(tokenHandle, False, tp, Marshal.SizeOf(tpPrevious), tpPrevious, retSize) Then
 
                 win32ErrorCode = Marshal.GetLastWin32Error()
+
+                Throw New Win32Exception(win32ErrorCode, "AdjustTokenPrivileges failed with error " & win32ErrorCode.ToString() & ".")
+
+            ElseIf Marshal.GetLastWin32Error() = 1300 Then
+                ' 1300 is ERROR_NOT_ALL_ASSIGNED: the token does not hold the privilege.
+                win32ErrorCode = 1300
 
                 Throw New Win32Exception(win32ErrorCode, "AdjustTokenPrivileges failed with error " & win32ErrorCode.ToString() & ".")
 
