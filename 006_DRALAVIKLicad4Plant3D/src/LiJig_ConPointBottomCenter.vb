@@ -16,6 +16,7 @@ Public Class LiJig_ConPointBottomCenter
 
     Protected Friend jigOpt As JigPromptPointOptions
     Private m_BottomCenterPoint As Point3d
+    Private m_HasBottomPoint As Boolean = False
     Private m_PipeDiameter As Double
     Private m_min_z As Double
     Private m_max_z As Double
@@ -58,7 +59,7 @@ Public Class LiJig_ConPointBottomCenter
 
             Do
                 userinput = m_ed.Drag(Me)
-                If (userinput.Status = PromptStatus.OK) Then
+                If (userinput.Status = PromptStatus.OK) AndAlso m_HasBottomPoint Then
                     loop_ = True
                 End If
             Loop While userinput.Status = PromptStatus.Keyword
@@ -147,6 +148,7 @@ Public Class LiJig_ConPointBottomCenter
                 End Try
                 'LiRemeasure--------------------------------------------------------------
                 m_BottomCenterPoint = New Point3d(m_PipeCenterPoint.X, m_PipeCenterPoint.Y, lastpt.Z)
+                m_HasBottomPoint = True
                 ' Equals the accepted distance, in drawing units.
                 m_SupportEdim = m_PipeCenterPoint.Z - m_BottomCenterPoint.Z
                 '-------------------------------------------------------------------------
