@@ -260,9 +260,9 @@ Public Class LiJig_PipeCenter
                 End If
 
                 If (status = PromptStatus.OK) Then
-                    ' Free mode can switch to vertical while keeping configuration 1, so it is
-                    ' refused here and the drag repeats.
-                    If (m_ConfigNo = 1 And m_PipeKind = "V") Then
+                    ' Free mode can switch to vertical while keeping configuration 1, 2 or 3, so it
+                    ' is refused here and the drag repeats.
+                    If (m_ConfigNo >= 1 And m_ConfigNo <= 3 And m_PipeKind = "V") Then
                         m_ed.WriteMessage(String.Format(My.Resources.VerticalPipeSupportWithConfigNoX0NotPossib, m_ConfigNo.ToString()) & vbCrLf)
                         status = PromptStatus.Keyword ' wiederhole die While-schleife
                         keywords = ""
