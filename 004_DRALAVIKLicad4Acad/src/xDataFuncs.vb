@@ -28,8 +28,8 @@ Module xDataFuncs
 
     ''' <summary>
     ''' The support's xdata: who made it ("LICAD_OLE" or "L3DIMP") and its hanger mark (GlobalVars.Supportdata); for a
-    ''' support LICAD returned also its pipe centre ("PipeCenter", in mm) and building points ("ConPt1", "ConPt2", in
-    ''' drawing units), as the Plant 3D SupportDef.GetInfo reads them back.
+    ''' support LICAD returned also its pipe centre ("PipeCenter") and building points ("ConPt1", "ConPt2"), in drawing
+    ''' units, as the Plant 3D SupportDef.GetInfo reads them back.
     ''' </summary>
     Public Function XdataForDralavikSupport(ByVal SupportGeneratedBy As String) As ResultBuffer
         RegisterApp(SUPPORT_APP)
@@ -40,7 +40,7 @@ Module xDataFuncs
         With GlobalVars.Supportdata
             If .ConnectionPoints IsNot Nothing Then
                 rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "PipeCenter"))
-                rb.Add(New TypedValue(DxfCode.ExtendedDataXCoordinate, .PipeCenter))
+                rb.Add(New TypedValue(DxfCode.ExtendedDataXCoordinate, .PipeCenter * CDbl(UnitConverter.MM2AcadUnits(HostApplicationServices.WorkingDatabase))))
                 For i As Integer = 0 To .ConnectionPoints.Length - 1
                     rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "ConPt" & (i + 1)))
                     rb.Add(New TypedValue(DxfCode.ExtendedDataXCoordinate, .ConnectionPoints(i) * CDbl(UnitConverter.MM2AcadUnits(HostApplicationServices.WorkingDatabase))))

@@ -415,6 +415,7 @@ Public Class SupportDef
                                             End If
                                             If (index + 1 = i) And (TV.TypeCode = 1010) Then
                                                 PipeCenterPt = TV.Value
+                                                PipeCenterPt = factor * PipeCenterPt
                                             End If
 
                                             If (indexConPt1 = -1) And (TV.TypeCode = 1000) AndAlso (TV.Value.ToString = "ConPt1") Then
@@ -589,7 +590,7 @@ StartPipeCenterJig:
                     jig2 = Nothing
                     ' The first point's width is converted to millimetres for this jig, and
                     ' supportEdim from the first jig is passed on.
-                    Dim jig3 As LiJig_ConPoint2_Conf4 = New LiJig_ConPoint2_Conf4(ConfigNo, PipeKind, acDoc, ed, acCurDb, acTrans, PipeCenterPt, ConPt, SupportOrientation, PipeDiameter, matrix, Width * AcadUnits2MM(acCurDb), lPipeDia / 2, 10000, supportEdim)
+                    Dim jig3 As LiJig_ConPoint2_Conf4 = New LiJig_ConPoint2_Conf4(ConfigNo, PipeKind, acDoc, ed, acCurDb, acTrans, PipeCenterPt, ConPt, SupportOrientation, lPipeDia, matrix, Width * AcadUnits2MM(acCurDb), lPipeDia / 2, 10000, supportEdim)
                     If Not jig3.StartJig() Then
                         ed.WriteMessage($"{vbCrLf}{My.Resources.Resources.CommandSupAborted3}{vbCrLf}")
                         acTrans.Abort()
@@ -704,7 +705,7 @@ StartPipeCenterJig:
             If (acUCSTblRec.XAxis.IsParallelTo(Vector3d.ZAxis)) Then
                 acUCSTblRec.YAxis = acUCSTblRec.XAxis.CrossProduct(Vector3d.XAxis)
             Else
-                acUCSTblRec.YAxis = Vector3d.ZAxis
+                acUCSTblRec.YAxis = (Vector3d.ZAxis - acUCSTblRec.XAxis * acUCSTblRec.XAxis.DotProduct(Vector3d.ZAxis)).GetNormal()
             End If
 
             'Before it was acView.TargetDisplacement and acView.ViewDirection
@@ -802,7 +803,7 @@ StartPipeCenterJig:
             'Nach der Neupositonierung muss das fenster wieder arritiert werden
             Dim viewportTableID As ObjectId = acDoc.Editor.ActiveViewportId
             Dim acVpTblRec As ViewportTableRecord
-            acVpTblRec = acTrans.GetObject(viewportTableID, OpenMode.ForRead)
+            acVpTblRec = acTrans.GetObject(viewportTableID, OpenMode.ForWrite)
 
             'UCS Icon am Ursprung anzeigen
             acVpTblRec.IconAtOrigin = True

@@ -200,6 +200,9 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Shared Operator *(d As Double, v As Vector3d) As Vector3d
             Return New Vector3d(d * v._x, d * v._y, d * v._z)
         End Operator
+        Public Shared Operator *(v As Vector3d, d As Double) As Vector3d
+            Return d * v
+        End Operator
 
         Public Shared Operator -(a As Vector3d) As Vector3d
             Return New Vector3d(-a._x, -a._y, -a._z)
