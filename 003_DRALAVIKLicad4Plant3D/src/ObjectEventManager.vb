@@ -132,6 +132,8 @@ Public Class ObjectEventManager
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 LogAndPrint(ex)
+            Finally
+                If rb IsNot Nothing Then rb.Dispose()
             End Try
         Else
             LogAndPrint(e.DBObject.GetRXClass().ToString & " is being unerased !!!")

@@ -115,6 +115,8 @@ Public Class ObjectEventManager
 				End If
 			Catch ex As Autodesk.AutoCAD.Runtime.Exception
 				GlobalFunctions.LogAndPrint(ex)
+			Finally
+				If rbuf IsNot Nothing Then rbuf.Dispose()
 			End Try
 
 		Else

@@ -103,6 +103,8 @@ Public Class ObjectEventManager
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 LogAndPrint(ex)
+            Finally
+                If oemXDataBuffer IsNot Nothing Then oemXDataBuffer.Dispose()
             End Try
         Else
             LogAndPrint(e.DBObject.GetRXClass().ToString + " is being unerased !!!")
