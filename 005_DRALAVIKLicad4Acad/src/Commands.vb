@@ -155,7 +155,7 @@ Public Class Commands
 
         Try
             ' Ask for complete name incl. path of L3D-file
-            Dim escapeL3DString As PromptResult = Application.DocumentManager.MdiActiveDocument.Editor.GetString(My.Resources.Resources.EnterCompleteL3DFilePath)
+            Dim escapeL3DString As PromptResult = Application.DocumentManager.MdiActiveDocument.Editor.GetString(New PromptStringOptions(My.Resources.Resources.EnterCompleteL3DFilePath) With {.AllowSpaces = True})
 
             ' Escape gives a non-OK status, and then nothing is imported.
             If escapeL3DString.Status <> PromptStatus.OK Then

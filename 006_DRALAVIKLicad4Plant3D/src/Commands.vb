@@ -158,7 +158,7 @@ Public Class Commands
         Try
             Dim myPromptResult As PromptResult
 
-            myPromptResult = Application.DocumentManager.MdiActiveDocument.Editor.GetString(My.Resources.EnterCompleteL3DFilePath)
+            myPromptResult = Application.DocumentManager.MdiActiveDocument.Editor.GetString(New PromptStringOptions(My.Resources.EnterCompleteL3DFilePath) With {.AllowSpaces = True})
             ' Escape, cancel, or any other non-OK status ends the command without importing.
             If myPromptResult.Status <> PromptStatus.OK Then
                 Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbCrLf & String.Format(My.Resources.X0CommandCanceled, CMD_L3D_IMPORT_NO_GUI) & vbCrLf)
