@@ -15,7 +15,7 @@ Partial Friend Module GlobalDbVar
             ' catalog length that still covers the requested one. Example: catalog lengths
             ' 200, 300 and 400 with CurrentLdim 250 give the row with L 300; CurrentLdim 450
             ' gives no row and the part-not-found error.
-            Dim strSQL As String = Me.strSqlSelect(strArtNo) + " and ((L*1) >= " & CurrentLdim & ") order by L"
+            Dim strSQL As String = Me.strSqlSelect(strArtNo) + " and ((L*1) >= " & CurrentLdim.ToString(System.Globalization.CultureInfo.InvariantCulture) & ") order by L"
 
             ' Command and reader are both disposed by the Using blocks, also when the
             ' not-found exception leaves the method.
@@ -82,7 +82,7 @@ Partial Friend Module GlobalDbVar
             ' Same length rule as type 46: the shortest catalog L that is not below
             ' CurrentLdim wins, and a length above every catalog entry ends in the not-found
             ' error.
-            Dim strSQL As String = Me.strSqlSelect(strArtNo) + " and ( (L*1) >= " & CurrentLdim & ") order by L"
+            Dim strSQL As String = Me.strSqlSelect(strArtNo) + " and ( (L*1) >= " & CurrentLdim.ToString(System.Globalization.CultureInfo.InvariantCulture) & ") order by L"
 
             Using sqlClcmd As DbCommand = Me.CreateDbCommandObject(strSQL)
                 Using sqlDRead As DbDataReader = Me.CreateDbDataReader(sqlClcmd)
