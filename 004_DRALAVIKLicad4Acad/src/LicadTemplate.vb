@@ -182,9 +182,9 @@ Public Class LiJig_PipeCenter
                     End If
                 End If
                 If status = PromptStatus.OK Then
-                    ' Configuration 1 is refused for vertical pipes. The point is not stored
-                    ' and resConfig keeps its earlier value.
-                    If m_ConfigNo = 1 And m_PipeKind = "V" Then
+                    ' Configurations 1 to 3 are refused for vertical pipes. The point is not
+                    ' stored and resConfig keeps its earlier value.
+                    If m_ConfigNo >= 1 And m_ConfigNo <= 3 And m_PipeKind = "V" Then
                         m_ed.WriteMessage(String.Format(My.Resources.Resources.VerticalPipeSupportWithConfigNoX0NotPossib, m_ConfigNo.ToString()) & vbCrLf)
                         ' -5005 is PromptStatus.Keyword, so the loop runs the drag again and the
                         ' user picks anew (another kind or configuration).
