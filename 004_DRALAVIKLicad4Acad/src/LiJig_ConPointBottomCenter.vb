@@ -151,7 +151,8 @@ Public Class LiJig_ConPointBottomCenter
                 m_HasBottomPoint = True
 
                 Return SamplerStatus.OK
-
+            Else
+                Return SamplerStatus.Cancel
             End If
 
         Catch ex As Exception

@@ -153,8 +153,9 @@ Public Class LiJig_ConPointBottomCenter
                 m_SupportEdim = m_PipeCenterPoint.Z - m_BottomCenterPoint.Z
                 '-------------------------------------------------------------------------
                 'end of:'LiRemeasure-------------------------------------------------------
-
+                Return SamplerStatus.OK
             End If
+            Return SamplerStatus.Cancel
         Catch ex As System.Exception
             LogAndPrint(ex)
             Return SamplerStatus.Cancel
