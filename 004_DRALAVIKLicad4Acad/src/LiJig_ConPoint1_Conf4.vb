@@ -215,6 +215,7 @@ Public Class LiJig_ConPoint1_Conf4
                         Return SamplerStatus.NoChange
                     End If
                     m_PrevSampledPt = prompt_res.Value
+                    lastpt = prompt_res.Value
 
                     ' Set the appropriate Value to Property value
                     Dim p1LocSys As Point3d
@@ -486,6 +487,7 @@ Public Class LiJig_ConPoint2_Conf4
 
                     ' Set the appropriate Value to Property value
                     m_PrevSampledPt = prompt_res.Value
+                    lastpt = prompt_res.Value
                     Dim p2LocSys As Point3d
                     Dim p1LocSys As Point3d
 

@@ -153,8 +153,8 @@ Public Class LiJig_TrapezeEdgePoint_Conf5
                 End If
                 Return SamplerStatus.OK
             ElseIf ptleft.Status = PromptStatus.OK Then
-                ' lastpt is set by the PointMonitor handler, so the movement test compares that
-                ' handler's point before and after AcquirePoint, not ptleft.Value.
+                ' The acquired point, typed or picked, replaces the PointMonitor handler's point.
+                lastpt = ptleft.Value
                 Dim coord As Vector3d = lastpt - oldpt
 
                 ' Moves under 0.001 drawing units return NoChange and do not redraw.

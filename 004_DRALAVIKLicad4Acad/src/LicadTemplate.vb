@@ -255,8 +255,9 @@ Public Class LiJig_PipeCenter
                 Return SamplerStatus.OK
 
             ElseIf pdo.Status = PromptStatus.OK Then
-                ' Returns NoChange when the monitor has not moved the center, which avoids a
-                ' redraw.
+                ' Returns NoChange when the point has not moved the center, which avoids a
+                ' redraw. A typed point counts like a picked one.
+                m_PipeCenterPoint = pdo.Value
                 If dBefo = m_PipeCenterPoint Then Return SamplerStatus.NoChange
                 Return SamplerStatus.OK
             Else
@@ -406,6 +407,7 @@ Public Class LiJig_ConPointTopCenter
                 End If
                 Return SamplerStatus.OK
             ElseIf pdo.Status = PromptStatus.OK Then
+                lastpt = pdo.Value
                 ' Moves under 0.001 drawing units count as no movement.
                 If (dBefo - lastpt).Length < 0.001 Then
                     Return SamplerStatus.NoChange

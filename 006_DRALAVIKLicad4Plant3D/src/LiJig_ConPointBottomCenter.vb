@@ -111,8 +111,8 @@ Public Class LiJig_ConPointBottomCenter
             SamplerCallCounter += 1 'counter for debug messages
             LogAndPrint("LiJig_ConPoint.Sampler: call counter = " & SamplerCallCounter.ToString & vbCrLf)
 
-            ' lastpt is written by the point monitor, not taken from jres, so the previous value
-            ' is captured before AcquirePoint.
+            ' lastpt is written by the point monitor, so the previous value is captured before
+            ' AcquirePoint. An accepted point then takes jres.Value, so typed input counts.
             Dim prevLastpt As Point3d = lastpt
 
             Dim jres As PromptPointResult = prompts.AcquirePoint(jigOpt)
@@ -128,6 +128,7 @@ Public Class LiJig_ConPointBottomCenter
             End If
 
             If (jres.Status = PromptStatus.OK) Then
+                lastpt = jres.Value
                 ' Moves under 0.001 drawing units count as none.
                 If (prevLastpt - lastpt).Length < 0.001 Then ' if there is no movement
                     Return SamplerStatus.NoChange
