@@ -144,7 +144,7 @@ TheErrorHandler:
     ''' Releases the table bound to cbType and closes the database opened in Load.
     ''' </summary>
     Private Sub ExportDialog_Disposed(sender As Object, e As System.EventArgs) Handles MyBase.Disposed
-        objDataTable.Dispose()
+        If objDataTable IsNot Nothing Then objDataTable.Dispose()
         DimDataDb.DBclose()
     End Sub
     Private Sub InsPartManDialog_Load(sender As Object,
@@ -1020,18 +1020,18 @@ TheErrorHandler:
             If IsNumeric(tbEdim.Text) = True Then
                 Dim iValue As Double
                 iValue = tbEdim.Text
-                If CDbl(tbEdim.Text) < CDbl(mydata_array(3, i_iArtNo)) Then
-                    tbEdim.Text = CStr(CDbl(mydata_array(3, i_iArtNo)))
+                If CDbl(tbEdim.Text) < System.Math.Min(CDbl(mydata_array(3, i_iArtNo)), CDbl(mydata_array(4, i_iArtNo))) Then
+                    tbEdim.Text = CStr(System.Math.Min(CDbl(mydata_array(3, i_iArtNo)), CDbl(mydata_array(4, i_iArtNo))))
                     Beep()
                     MsgBox(My.Resources.Input_value_less_than_allowed_minimum, MsgBoxStyle.Critical)
                 End If
-                If CDbl(tbEdim.Text) > CDbl(mydata_array(4, i_iArtNo)) Then
-                    tbEdim.Text = CStr(CDbl(mydata_array(4, i_iArtNo)))
+                If CDbl(tbEdim.Text) > System.Math.Max(CDbl(mydata_array(3, i_iArtNo)), CDbl(mydata_array(4, i_iArtNo))) Then
+                    tbEdim.Text = CStr(System.Math.Max(CDbl(mydata_array(3, i_iArtNo)), CDbl(mydata_array(4, i_iArtNo))))
                     Beep()
                     MsgBox(My.Resources.Input_value_greater_than_allowed_maximum, MsgBoxStyle.Critical)
                 End If
-                ' A negative result leaves the other box unchanged.
-                iValue = CDbl(tbEdim.Text) - CDbl(mydata_array(3, i_iArtNo))
+                ' The position is the distance of E from row 3, whichever way the range runs.
+                iValue = System.Math.Abs(CDbl(tbEdim.Text) - CDbl(mydata_array(3, i_iArtNo)))
                 If iValue >= 0 Then
                     tbBlockPos.Text = iValue
                 End If
