@@ -208,6 +208,9 @@ Friend Class AdminCheck
                 ' => see: https://support.microsoft.com/en-us/kb/304301
                 rc = Marshal.GetLastWin32Error()
                 Throw New Win32Exception(rc, "AdjustTokenPrivileges failed with error " & rc.ToString & ".")
+            ElseIf Marshal.GetLastWin32Error() = 1300 Then
+                ' 1300 is ERROR_NOT_ALL_ASSIGNED: the token does not hold the privilege.
+                Throw New Win32Exception(1300, "AdjustTokenPrivileges failed with error 1300.")
             End If
 
         Finally
