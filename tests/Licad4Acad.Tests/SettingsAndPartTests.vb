@@ -188,6 +188,40 @@ Public Class SettingsAndPartTests
         End Try
     End Sub
 
+    ''' <summary>A type whose parts lie in two tables lists the parts of both; E typed inside a range that runs downwards
+    ''' (type 16.15: e 400 less the travel 75) is kept, and the blocking position is its distance from e.</summary>
+    <Fact>
+    Public Sub TwoTablesGiveOnePartListAndEInsideADownwardRangeIsKept()
+        For Each table In {"DralavikTypes", "TYP11", "TYP65", "TYP16_15"}
+            TestCatalog.Clear(table)
+        Next
+        TestCatalog.Insert("DralavikTypes", "ID", 1, "TypSchluessel", "TYPE11", "TabName", "TYP11, TYP65", "ManSelAllowed", 1, "Ldim", 1)
+        TestCatalog.Insert("DralavikTypes", "ID", 2, "TypSchluessel", "TYPE16..15", "TabName", "TYP16_15", "ManSelAllowed", 1, "BlockPos", 1, "Edim", 1)
+        TestCatalog.Insert("TYP11", "TypNr", "112115", "l", 300.0)
+        TestCatalog.Insert("TYP65", "TypNr", "651200", "l", 1200.0)
+        TestCatalog.Insert("TYP16_15", "TypNr", "162115", "e", 400.0)
+        Dim host = TestHost.Start()
+        Try
+            Dim dlg As InsPartManDialog = Nothing
+            Assert.Empty(TestHost.AnswerBoxes(Sub()
+                                                  host.Execute("L4AL10PART")
+                                                  dlg = OpenForm(Of InsPartManDialog)()
+                                              End Sub))
+            Assert.Equal({"112115", "651200"}, dlg.cbArtNo.Items.Cast(Of Object)().Select(Function(i) CStr(i)))
+            dlg.cbType.SelectedIndex = dlg.cbType.FindStringExact("TYPE16..15")
+            Assert.Empty(TestHost.AnswerBoxes(Sub()
+                                                  dlg.tbEdim.Text = "350"
+                                                  Dim checkedBy = Now.AddSeconds(1.5)
+                                                  Do While Now < checkedBy
+                                                      host.DoEvents() : Threading.Thread.Sleep(20)
+                                                  Loop
+                                              End Sub))
+            Assert.Equal({"350", "50"}, {dlg.tbEdim.Text, dlg.tbBlockPos.Text})
+        Finally
+            host.Finish()
+        End Try
+    End Sub
+
     ' ---- helpers ----
 
     Private Shared ReadOnly Property SettingsFile As String
