@@ -390,7 +390,7 @@ Module LiType54
         Solid1.Dispose()
 
         ' The fifth character becomes "1" so the sleeve comes from the 54.1 builder, e.g. "542305"
-        ' gives "541305".
+        ' gives "542315".
         strLiArtikel = Left(TempArtikel, 4) & "1" & Mid(TempArtikel, 6, 1)
         Solid1 = Li_54_19b(strLiArtikel)
         Solid0.BooleanOperation(BooleanOperationType.BoolUnite, Solid1)
