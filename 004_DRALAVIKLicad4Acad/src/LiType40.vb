@@ -20,13 +20,13 @@ Module LiType40
     Function Li40(strLiArtikel As String) As Solid3d
 
         Dim li()                    As TypeDefs.Vector  'Punkte für das Viereck
-        Dim objMystery1             As Solid3d          'Pipe objects
-        Dim objMystery2             As Solid3d
+        Dim objSol             As Solid3d          'Pipe objects
+        Dim objHlp             As Solid3d
         Dim typeData                As TypeStructs.TYPE40
 
         ReDim li(9 + 6)
-        objMystery1 = Nothing
-        objMystery2 = Nothing
+        objSol = Nothing
+        objHlp = Nothing
 
         '-----------------------------------------------------------------------------------------
 
@@ -60,12 +60,12 @@ Module LiType40
 
 
             ' Draw at origin
-            If objMystery1 Is Nothing Then
-                objMystery1 = Draw3Dobjects.PlaZyl(li(0), li(1), typeData.D2)
+            If objSol Is Nothing Then
+                objSol = Draw3Dobjects.PlaZyl(li(0), li(1), typeData.D2)
             Else
-                objMystery2 = Draw3Dobjects.PlaZyl(li(0), li(1), typeData.D2)
-                objMystery1.BooleanOperation(BooleanOperationType.BoolUnite, objMystery2)
-                objMystery2.Dispose()
+                objHlp = Draw3Dobjects.PlaZyl(li(0), li(1), typeData.D2)
+                objSol.BooleanOperation(BooleanOperationType.BoolUnite, objHlp)
+                objHlp.Dispose()
             End If
 
         Next
@@ -96,21 +96,21 @@ Module LiType40
 
 
         'undersupport
-        objMystery2 = Draw3Dobjects.PlaRob(Math.PI, li(3), li)
-        objMystery1.BooleanOperation(BooleanOperationType.BoolUnite, objMystery2)
-        objMystery2.Dispose()
+        objHlp = Draw3Dobjects.PlaRob(Math.PI, li(3), li)
+        objSol.BooleanOperation(BooleanOperationType.BoolUnite, objHlp)
+        objHlp.Dispose()
 
 
         ' This runs after all unions, so the whole body shifts by LiEMass in z.
         If insertPartManual Then
             'move the part to its real (device) E-Mass
-            Call MoveObject(objMystery1, 0, 0, LiEMass)
+            Call MoveObject(objSol, 0, 0, LiEMass)
         End If
 
         ' This function tags its own result; Li41 and Li42 tag theirs in the dispatcher.
-        Call xDataFuncs.AddXdataToLISEGApart(objMystery1, strLiArtikel, -99999, -99999, -99999)
+        Call xDataFuncs.AddXdataToLISEGApart(objSol, strLiArtikel, -99999, -99999, -99999)
 
-        Li40 = objMystery1
+        Li40 = objSol
 
     End Function
 

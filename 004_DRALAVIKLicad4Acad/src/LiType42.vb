@@ -20,7 +20,7 @@ Module LiType42
     Function Li__IP(strLiArtikel As String) As Solid3d
         Dim TYPE__IP       As TypeStructs.TYPE__IP
         Dim xyz(2)              As TypeDefs.Vector
-        Dim objMystery      As Solid3d
+        Dim objSol      As Solid3d
         TYPE__IP = DimDataDb.LiDB_GetType__IP(strLiArtikel)
 
         ' A LiRohrDM below 1 in magnitude counts as not yet set and is looked up from the clamp
@@ -46,10 +46,10 @@ Module LiType42
         xyz(1).y = xyz(0).y
         xyz(1).z = xyz(0).z
 
-        objMystery = draw3dobjects.PlaZyl(xyz(0), xyz(1), LiRohrDM)
+        objSol = draw3dobjects.PlaZyl(xyz(0), xyz(1), LiRohrDM)
 
         ' No extended data is attached in this function.
-        Li__IP = objMystery
+        Li__IP = objSol
 
     End Function
 
@@ -85,7 +85,7 @@ Module LiType42
     Function Li_42_00(strLiArtikel As String) As Solid3d
         Dim TYPE4200                  As TypeStructs.TYPE4200
         Dim xyz(2)                  As TypeDefs.Vector
-        Dim objMystery          As Solid3d
+        Dim objSol          As Solid3d
         TYPE4200 = DimDataDb.LiDB_GetType4200(strLiArtikel)
 
         If insertPartManual Then
@@ -104,9 +104,9 @@ Module LiType42
         xyz(1).y = xyz(0).y
         xyz(1).z = xyz(0).z
 
-        objMystery = draw3dobjects.PlaZyl(xyz(0), xyz(1), LiRohrDM)
+        objSol = draw3dobjects.PlaZyl(xyz(0), xyz(1), LiRohrDM)
 
-        Li_42_00 = objMystery
+        Li_42_00 = objSol
 
     End Function
 
@@ -121,7 +121,7 @@ Module LiType42
         Dim TYPE42_17                   As TypeStructs.TYPE42_17
         Dim xyz(15)                 As TypeDefs.Vector
         Dim li(11)                  As Entity
-        Dim objMystery, temp        As Solid3d
+        Dim objSol, temp        As Solid3d
         TYPE42_17 = DimDataDb.LiDB_GetType42_17(strLiArtikel)
 
 
@@ -274,7 +274,7 @@ Module LiType42
         ' - 1.5g, so the profile is closed.
         li(11) = draw2dFuncs.CreateLine(xyz(0), xyz(1), "X")
 
-        objMystery = draw3dobjects.PlaSurProjFromFaceDef(li, TYPE42_17.a, "YZ")
+        objSol = draw3dobjects.PlaSurProjFromFaceDef(li, TYPE42_17.a, "YZ")
 
         Dim li2(7) As Entity
 
@@ -351,7 +351,7 @@ Module LiType42
         temp = draw3dobjects.PlaSurProjFromFaceDef(li2, TYPE42_17.a, "YZ")
 
         ' objects
-        objMystery.BooleanOperation(BooleanOperationType.BoolUnite, temp)
+        objSol.BooleanOperation(BooleanOperationType.BoolUnite, temp)
         temp.Dispose()
 
         '----------------------------------------------
@@ -369,10 +369,10 @@ Module LiType42
 
         temp = draw3dobjects.PlaZyl(xyz(0), xyz(1), TYPE42_17.g)
         ' objects
-        objMystery.BooleanOperation(BooleanOperationType.BoolUnite, temp)
+        objSol.BooleanOperation(BooleanOperationType.BoolUnite, temp)
         temp.Dispose()
 
-        Li_42_17 = objMystery
+        Li_42_17 = objSol
 
     End Function
 
@@ -390,10 +390,10 @@ Module LiType42
         Dim li3d(2)                     As Double
         Dim li3d1(2)                    As Double
         Dim li3d2(2)                    As Double
-        Dim objMystery              As Solid3d
-        Dim objMystery1             As Solid3d
+        Dim objSol              As Solid3d
+        Dim objHlp             As Solid3d
 
-        objMystery = Nothing
+        objSol = Nothing
 
 
         '================ seitliche Bleche ==================
@@ -498,15 +498,15 @@ Module LiType42
 
 
         ' The profile plane is at x = -B/2 and is extruded by B.
-        objMystery = draw3dobjects.PlaSurProjFromFaceDef(li, TYPE42.B, "YZ")
+        objSol = draw3dobjects.PlaSurProjFromFaceDef(li, TYPE42.B, "YZ")
 
         '--------------------------------------------------------------------
         ' schiene mit 5 ausschneiden
 
-        objMystery1 = objMystery.Clone()
-        RotateObjectAboutZ(objMystery1, 180 / 180 * Math.PI)
-        objMystery.BooleanOperation(BooleanOperationType.BoolUnite, objMystery1)
-        objMystery1.Dispose()
+        objHlp = objSol.Clone()
+        RotateObjectAboutZ(objHlp, 180 / 180 * Math.PI)
+        objSol.BooleanOperation(BooleanOperationType.BoolUnite, objHlp)
+        objHlp.Dispose()
 
         ' Prepare name of temp object to cut
         '                ----------------------------
@@ -536,9 +536,9 @@ Module LiType42
         xyz(1) = xyz(0)
         xyz(1).y = xyz(0).y + 4 * TYPE42.F
 
-        objMystery1 = draw3dobjects.PlaZyl(xyz(0), xyz(1), TYPE42.D2)
-        objMystery.BooleanOperation(BooleanOperationType.BoolUnite, objMystery1)
-        objMystery1.Dispose()
+        objHlp = draw3dobjects.PlaZyl(xyz(0), xyz(1), TYPE42.D2)
+        objSol.BooleanOperation(BooleanOperationType.BoolUnite, objHlp)
+        objHlp.Dispose()
 
         ' Prepare name of temp object to cut
         '                ----------------------------
@@ -567,12 +567,12 @@ Module LiType42
         xyz(1) = xyz(0)
         xyz(1).y = xyz(0).y + 4 * TYPE42.F
 
-        objMystery1 = draw3dobjects.PlaZyl(xyz(0), xyz(1), TYPE42.D2)
-        objMystery.BooleanOperation(BooleanOperationType.BoolUnite, objMystery1)
-        objMystery1.Dispose()
+        objHlp = draw3dobjects.PlaZyl(xyz(0), xyz(1), TYPE42.D2)
+        objSol.BooleanOperation(BooleanOperationType.BoolUnite, objHlp)
+        objHlp.Dispose()
 
         ' No extended data is attached here; Li42 adds it.
-        Li_42standard = objMystery
+        Li_42standard = objSol
 
     End Function
 

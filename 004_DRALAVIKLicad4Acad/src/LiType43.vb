@@ -27,9 +27,9 @@ Module LiType43
         Dim xyz2(15)                As TypeDefs.Vector
         Dim li(7)                   As Entity
         Dim li3d(2)                 As Double
-        Dim objMystery              As Solid3d
-        Dim objMystery1             As Solid3d
-        objMystery1 = Nothing
+        Dim objSol              As Solid3d
+        Dim objHlp             As Solid3d
+        objHlp = Nothing
 
         '================ seitliche Bleche ==================
         TYPE43 = DimDataDb.LiDB_GetType43(strLiArtikel)
@@ -129,13 +129,13 @@ Module LiType43
         xyz2(1).z = TYPE43.c
         li(7) = draw2dFuncs.CreateLine(xyz2(0), xyz2(1), "X")
 
-        objMystery = draw3dobjects.PlaSurProjFromFaceDef(li, TYPE43.B, "YZ")
+        objSol = draw3dobjects.PlaSurProjFromFaceDef(li, TYPE43.B, "YZ")
 
         ' A copy turned by π about Z is united with the original, giving the mirrored second side.
-        objMystery1 = objMystery.Clone()
-        RotateObjectAboutZ(objMystery1, Math.PI)
-        objMystery.BooleanOperation(BooleanOperationType.BoolUnite, objMystery1)
-        objMystery1.Dispose()
+        objHlp = objSol.Clone()
+        RotateObjectAboutZ(objHlp, Math.PI)
+        objSol.BooleanOperation(BooleanOperationType.BoolUnite, objHlp)
+        objHlp.Dispose()
 
         '--------------------------------------------------------------------
         ' Prepare name of temp object to cut
@@ -162,9 +162,9 @@ Module LiType43
         xyz2(1) = xyz2(0)
         xyz2(1).y = xyz2(0).y + 4 * TYPE43.F
 
-        objMystery1 = draw3dobjects.PlaZyl(xyz2(0), xyz2(1), TYPE43.D1)
-        objMystery.BooleanOperation(BooleanOperationType.BoolUnite, objMystery1)
-        objMystery1.Dispose()
+        objHlp = draw3dobjects.PlaZyl(xyz2(0), xyz2(1), TYPE43.D1)
+        objSol.BooleanOperation(BooleanOperationType.BoolUnite, objHlp)
+        objHlp.Dispose()
         '--------------------------------------------------------------------
         ' Prepare name of temp object to cut
         '                ----------------------------
@@ -189,9 +189,9 @@ Module LiType43
         xyz2(1) = xyz2(0)
         xyz2(1).y = xyz2(0).y + 3 * TYPE43.F
 
-        objMystery1 = draw3dobjects.PlaZyl(xyz2(0), xyz2(1), TYPE43.D2)
-        objMystery.BooleanOperation(BooleanOperationType.BoolUnite, objMystery1)
-        objMystery1.Dispose()
+        objHlp = draw3dobjects.PlaZyl(xyz2(0), xyz2(1), TYPE43.D2)
+        objSol.BooleanOperation(BooleanOperationType.BoolUnite, objHlp)
+        objHlp.Dispose()
         '--------------------------------------------------------------------
         ' Prepare name of temp object to cut
         '                ----------------------------
@@ -214,14 +214,14 @@ Module LiType43
         xyz2(1) = xyz2(0)
         xyz2(1).y = xyz2(0).y + 3 * TYPE43.F
 
-        objMystery1 = draw3dobjects.PlaZyl(xyz2(0), xyz2(1), TYPE43.D2)
-        objMystery.BooleanOperation(BooleanOperationType.BoolUnite, objMystery1)
-        objMystery1.Dispose()
+        objHlp = draw3dobjects.PlaZyl(xyz2(0), xyz2(1), TYPE43.D2)
+        objSol.BooleanOperation(BooleanOperationType.BoolUnite, objHlp)
+        objHlp.Dispose()
 
 
         ' This function tags its own result, as Li40 does; Li41 and Li42 tag in their dispatchers.
-        Call xDataFuncs.AddXdataToLISEGApart(objMystery, strLiArtikel, -99999, -99999, -99999)
-        Li43 = objMystery
+        Call xDataFuncs.AddXdataToLISEGApart(objSol, strLiArtikel, -99999, -99999, -99999)
+        Li43 = objSol
 
     End Function
 
