@@ -10,7 +10,7 @@ Module LiType25
     ''' </summary>
     Function Li25m(ByVal strLiArtikel As String) As Solid3d
         Dim Li25Core As Solid3d = Nothing
-        Dim leanCore As Solid3d = Nothing
+        Dim footPart As Solid3d = Nothing
         Dim Typ72_artikel As String
 
         If GlobalVars.WithType_71_72 = True Then
@@ -18,11 +18,11 @@ Module LiType25
             Typ72_artikel = "72" & Mid(strLiArtikel, 3, 1) & "928"
             Li25Core = LiType72.Li72(Typ72_artikel)
 
-            leanCore = Li25(strLiArtikel)
+            footPart = Li25(strLiArtikel)
             ' A zero move leaves Li25 where it was built.
-            TransformObjFuncs.MoveObject(leanCore, 0.0, 0.0, 0.0)
-            Li25Core.BooleanOperation(BooleanOperationType.BoolUnite, leanCore)
-            leanCore.Dispose()
+            TransformObjFuncs.MoveObject(footPart, 0.0, 0.0, 0.0)
+            Li25Core.BooleanOperation(BooleanOperationType.BoolUnite, footPart)
+            footPart.Dispose()
         Else
             Li25Core = Li25(strLiArtikel)
         End If
@@ -37,7 +37,7 @@ Module LiType25
     Function Li25(ByVal strLiArtikel As String) As Solid3d
         Dim Line3d(0 To 7) As TypeDefs.Vector
         Dim Typ25Dims As TypeStructs.TYPE25
-        Dim leanCore As Solid3d = Nothing
+        Dim externalSolid3d As Solid3d = Nothing
         Dim I25soild3d As Solid3d
 
         Typ25Dims = GlobalDbVar.DimDataDb.LiDB_GetType25(strLiArtikel)
@@ -61,9 +61,9 @@ Module LiType25
         Line3d(1).y = 0.0
         Line3d(1).z = 0.0
 
-        leanCore = CType(Draw3Dobjects.PlaZyl(Line3d(0), Line3d(1), Typ25Dims.a), Solid3d)
-        I25soild3d.BooleanOperation(BooleanOperationType.BoolUnite, leanCore)
-        leanCore.Dispose()
+        externalSolid3d = CType(Draw3Dobjects.PlaZyl(Line3d(0), Line3d(1), Typ25Dims.a), Solid3d)
+        I25soild3d.BooleanOperation(BooleanOperationType.BoolUnite, externalSolid3d)
+        externalSolid3d.Dispose()
         xDataFuncs.AddXdataToLISEGApart(I25soild3d, strLiArtikel, GlobalVars.LiEMass, -99999, -99999)
         Li25 = I25soild3d
     End Function
