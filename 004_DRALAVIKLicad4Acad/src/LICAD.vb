@@ -220,9 +220,8 @@ Public Class LICAD
 
                 Dim zDir As Vector3d = Vector3d.ZAxis
                 Dim yDir As Vector3d = zDir.CrossProduct(direction)
-                Dim xDir As Vector3d = Vector3d.ZAxis
 
-                Dim acMtx As Matrix3d = Matrix3d.AlignCoordinateSystem(PipeCenter, direction, yDir, xDir, _
+                Dim acMtx As Matrix3d = Matrix3d.AlignCoordinateSystem(PipeCenter, direction, yDir, zDir, _
                                                                    Point3d.Origin, Vector3d.XAxis, Vector3d.YAxis, Vector3d.ZAxis)
 
                 PipeCenter.TransformBy(acMtx)
@@ -272,7 +271,7 @@ Public Class LICAD
 
             Dim zDir1 As Vector3d = Vector3d.ZAxis
             Dim yDir1 As Vector3d = zDir1.CrossProduct(xDir1)
-            Dim xDir2 As Vector3d = xDir1.CrossProduct(yDir1)
+            Dim zDir2 As Vector3d = xDir1.CrossProduct(yDir1)
 
             ' Vertical pipes get a fixed frame: x up, y along world Y, z along -X. The support
             ' orientation still reaches LICAD through SupportxDirection.
@@ -296,9 +295,9 @@ Public Class LICAD
                 oPipe.Orientation.yDir.X = yDir1.X
                 oPipe.Orientation.yDir.Y = yDir1.Y
                 oPipe.Orientation.yDir.Z = yDir1.Z
-                oPipe.Orientation.zDir.X = xDir2.X
-                oPipe.Orientation.zDir.Y = xDir2.Y
-                oPipe.Orientation.zDir.Z = xDir2.Z
+                oPipe.Orientation.zDir.X = zDir2.X
+                oPipe.Orientation.zDir.Y = zDir2.Y
+                oPipe.Orientation.zDir.Z = zDir2.Z
 
             End If
 
@@ -310,7 +309,7 @@ Public Class LICAD
             oPipe.Movement.X = Nothing
             oPipe.Movement.Y = Nothing
             oPipe.Movement.Z = Nothing
-            Dim PipeKind2 As String = ""
+            Dim sCustomerDrwNo As String = ""
             Dim LicadThread As Threading.Thread
             ' GenerateSupport blocks this thread until LICAD returns, so the LICAD window is
             ' raised from a separate thread. The thread is started before any later failure can
@@ -326,7 +325,7 @@ Public Class LICAD
 
             oSupport.HangerMarkNo = sHangerMarkNo
             oSupport.LicadDrwNo = sLicadDrwNo
-            oSupport.CustomerDrwNo = PipeKind2
+            oSupport.CustomerDrwNo = sCustomerDrwNo
             oSupport.ConfigurationNumber = LiKonfi
             oSupport.BuildingConnectionPoints = oConnectionPoints
             oSupport.ProjectID = Nothing
@@ -619,7 +618,7 @@ Public Class LICAD
             Dim PipeDiameter As Double
             Dim Trapeze2ZOffset As Double
             Dim dWidth As Double
-            Dim dPipeKind As String
+            Dim sPipeKind As String
             Dim PartStructure() As L3DfileFuncs.PartStructure
 
             sHangerMarkNo = ""
@@ -633,12 +632,12 @@ Public Class LICAD
             End If
 
             GlobalDbVar.DimDataDb.DBopen()
-            dPipeKind = ""
+            sPipeKind = ""
             LogAndPrint("Get Position of Support from AutoCAD")
             'Get Position from Autocad Supportsymbol
-            If GetInfo(ConfigNo, Position, Orientation, ConPoint, ConPointNormal, ConPoint2, ConPoint2Normal, PipeDiameter, Trapeze2ZOffset, dWidth, dPipeKind, sHangerMarkNo).Equals(0) Then
+            If GetInfo(ConfigNo, Position, Orientation, ConPoint, ConPointNormal, ConPoint2, ConPoint2Normal, PipeDiameter, Trapeze2ZOffset, dWidth, sPipeKind, sHangerMarkNo).Equals(0) Then
                 ' RunLicad runs only when GetInfo returns 0.
-                RunLicad(SelectedSupportOid, sHangerMarkNo, ConfigNo, Position, Orientation, ConPoint, ConPointNormal, ConPoint2, ConPoint2Normal, PipeDiameter, Trapeze2ZOffset, dWidth, dPipeKind)
+                RunLicad(SelectedSupportOid, sHangerMarkNo, ConfigNo, Position, Orientation, ConPoint, ConPointNormal, ConPoint2, ConPoint2Normal, PipeDiameter, Trapeze2ZOffset, dWidth, sPipeKind)
 
             End If
 
