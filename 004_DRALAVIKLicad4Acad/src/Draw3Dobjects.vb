@@ -130,10 +130,10 @@ Module Draw3Dobjects
                 Try
                     Dim rgncoll As DBObjectCollection = Region.CreateFromCurves(dbcollection)
                     Dim rgn As Region = rgncoll(0)
-                    Dim dbtr As New Point3d(AxisPoint.x, AxisPoint.y, AxisPoint.z)
+                    Dim axisPt As New Point3d(AxisPoint.x, AxisPoint.y, AxisPoint.z)
                     Dim axisVec As New Vector3d(Axisdir.x, Axisdir.y, Axisdir.z)
                     pl = New Solid3d
-                    pl.Revolve(rgn, dbtr, axisVec, angle)
+                    pl.Revolve(rgn, axisPt, axisVec, angle)
 
                     'Dispose
                     rgncoll.Dispose()
@@ -282,10 +282,10 @@ Module Draw3Dobjects
         ' The circle centre lies midway in y between the two points, and the radius is half their
         ' y distance. Example: y 0 and 50 give centre y 25 and radius 25. Only the y value of
         ' upkt(1) is used.
-        Dim bprtst As New Point3d(upkt(0).x, upkt(0).y + ((upkt(1).y - upkt(0).y) / 2.0#), upkt(0).z)
+        Dim cirCenter As New Point3d(upkt(0).x, upkt(0).y + ((upkt(1).y - upkt(0).y) / 2.0#), upkt(0).z)
 
         cirr = Math.Abs(upkt(0).y - upkt(1).y) / 2.0#
-        Dim c As New Circle(bprtst, Vector3d.ZAxis, cirr)
+        Dim c As New Circle(cirCenter, Vector3d.ZAxis, cirr)
         Dim cirCol As New DBObjectCollection()
         cirCol.Add(c)
 

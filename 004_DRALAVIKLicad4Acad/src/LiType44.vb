@@ -6,20 +6,20 @@ Imports UTILITIES = DRALAVIK.Licad4Acad.Utils
 ''' </summary>
 Friend Module LiType44
     Public Function Li44(ByVal strLiArtikel As String) As Autodesk.AutoCAD.DatabaseServices.Solid3d
-        Dim returnDoc As Autodesk.AutoCAD.DatabaseServices.Solid3d
+        Dim returnSolid As Autodesk.AutoCAD.DatabaseServices.Solid3d
         ' Mid is 1-based, so this tests the fifth character of the article number. A string
         ' shorter than five characters makes Mid return "", which selects the standard variant.
         If Mid(strLiArtikel, 5, 1) = "5" Then
-            returnDoc = Li_44_5(strLiArtikel)
+            returnSolid = Li_44_5(strLiArtikel)
         Else
-            returnDoc = Li_44_standard(strLiArtikel)
+            returnSolid = Li_44_standard(strLiArtikel)
         End If
 
         ' Both variants are tagged here, after construction, with -99999 in all three numeric
         ' slots. Li45 passes LiBreiteEing in the second slot instead.
-        xDataFuncs.AddXdataToLISEGApart(returnDoc, strLiArtikel, -99999, -99999, -99999)
+        xDataFuncs.AddXdataToLISEGApart(returnSolid, strLiArtikel, -99999, -99999, -99999)
 
-        Return returnDoc
+        Return returnSolid
     End Function
 
     Public Function Li_44_5(ByVal strLiArtikel As String) As Autodesk.AutoCAD.DatabaseServices.Solid3d

@@ -32,7 +32,7 @@ Module LiType76
         Dim vecPoint(15) As Vector
         Dim objSol As Solid3d
         Dim objTemp As Solid3d
-        Dim objBackup As Solid3d
+        Dim objTempRot As Solid3d
 
 
         '****************************************************
@@ -120,25 +120,25 @@ Module LiType76
         ' Four copies fill the corners. objTemp sits at (-x, -y) and the turned copy at (+x, +y),
         ' and each is also moved by Laenge + a2 to the other y side. Laenge = 100, a2 = 20 give
         ' centres at y = ±60.
-        objBackup = objTemp.Clone()
-        RotateObjectAboutZ(objBackup, PI)
+        objTempRot = objTemp.Clone()
+        RotateObjectAboutZ(objTempRot, PI)
 
-        Dim objBackup2 As Solid3d
-        objBackup2 = objTemp.Clone()
-        MoveObject(objBackup2, 0, Laenge + TypeX.a2, 0)
+        Dim objTempMoved As Solid3d
+        objTempMoved = objTemp.Clone()
+        MoveObject(objTempMoved, 0, Laenge + TypeX.a2, 0)
 
-        Dim objBackup3 As Solid3d
-        objBackup3 = objBackup.Clone()
-        MoveObject(objBackup3, 0, -Laenge - TypeX.a2, 0)
+        Dim objTempRotMoved As Solid3d
+        objTempRotMoved = objTempRot.Clone()
+        MoveObject(objTempRotMoved, 0, -Laenge - TypeX.a2, 0)
 
         objSol.BooleanOperation(BooleanOperationType.BoolUnite, objTemp)
-        objSol.BooleanOperation(BooleanOperationType.BoolUnite, objBackup)
-        objSol.BooleanOperation(BooleanOperationType.BoolUnite, objBackup2)
-        objSol.BooleanOperation(BooleanOperationType.BoolUnite, objBackup3)
+        objSol.BooleanOperation(BooleanOperationType.BoolUnite, objTempRot)
+        objSol.BooleanOperation(BooleanOperationType.BoolUnite, objTempMoved)
+        objSol.BooleanOperation(BooleanOperationType.BoolUnite, objTempRotMoved)
         objTemp.Dispose()
-        objBackup.Dispose()
-        objBackup2.Dispose()
-        objBackup3.Dispose()
+        objTempRot.Dispose()
+        objTempMoved.Dispose()
+        objTempRotMoved.Dispose()
 
         'XDATA hinzufügen:
         AddXdataToLISEGApart(objSol, strLiArtikel, -99999, LiBreiteArtikel, Laenge)
@@ -155,7 +155,7 @@ Module LiType76
         Dim vecPoint(15) As Vector
         Dim objSol As Solid3d
         Dim objTemp As Solid3d
-        Dim objBackup As Solid3d
+        Dim objTempRot As Solid3d
 
         '1) Bezeichnungen: 
         '   Schellenhöhe: 	H
@@ -239,17 +239,17 @@ Module LiType76
 
         ' The copy is turned before it is moved, so the offset applies to the already turned part.
         ' Swapping the two steps would place it elsewhere.
-        objBackup = objTemp.Clone()
-        RotateObjectAboutZ(objBackup, PI)
+        objTempRot = objTemp.Clone()
+        RotateObjectAboutZ(objTempRot, PI)
         vecPoint(0).x = -TypeX.e + TypeX.a / 2
         vecPoint(0).y = -Breite / 2 - Laenge
         vecPoint(0).z = 0
-        MoveObject(objBackup, vecPoint(0).x, vecPoint(0).y, vecPoint(0).z)
+        MoveObject(objTempRot, vecPoint(0).x, vecPoint(0).y, vecPoint(0).z)
 
         objSol.BooleanOperation(BooleanOperationType.BoolUnite, objTemp)
-        objSol.BooleanOperation(BooleanOperationType.BoolUnite, objBackup)
+        objSol.BooleanOperation(BooleanOperationType.BoolUnite, objTempRot)
         objTemp.Dispose()
-        objBackup.Dispose()
+        objTempRot.Dispose()
 
         'XDATA hinzufügen:
         AddXdataToLISEGApart(objSol, strLiArtikel, -99999, LiBreiteEing, -99999)
