@@ -90,7 +90,7 @@ Public Class ObjectEventManager
 
                 If Not rb Is Nothing Then
                     Dim oid As Autodesk.AutoCAD.DatabaseServices.ObjectId = New ObjectId()
-                    Dim HangerType As String = ""
+                    Dim HangerMark As String = ""
                     Dim iIndxLicado As Integer = -1
                     Try
                         If Not rb Is Nothing Then
@@ -109,7 +109,7 @@ Public Class ObjectEventManager
 
                                 If iIndxHangermark + 1 = iIndxCount And typValue.TypeCode = CType(1000, Short) Then
                                     oid = e.DBObject.ObjectId
-                                    HangerType = CType(typValue.Value, String)
+                                    HangerMark = CType(typValue.Value, String)
                                     Exit For
                                 End If
 
@@ -120,8 +120,8 @@ Public Class ObjectEventManager
 
                             ' A pair is added only when "LICAD_OLE" was seen and the hanger type
                             ' is not empty; duplicates are not filtered.
-                            If iIndxLicado <> -1 And Not IsNothing(oid) And HangerType <> "" Then
-                                m_oids.Add(New System.Collections.Generic.KeyValuePair(Of ObjectId, String)(oid, HangerType))
+                            If iIndxLicado <> -1 And Not IsNothing(oid) And HangerMark <> "" Then
+                                m_oids.Add(New System.Collections.Generic.KeyValuePair(Of ObjectId, String)(oid, HangerMark))
                             End If
                         End If
                     Catch ex As System.Exception

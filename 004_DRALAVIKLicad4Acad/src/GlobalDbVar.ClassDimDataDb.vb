@@ -21,51 +21,51 @@ Partial Module GlobalDbVar
         ''' with L 150. Throws EPart3DdataDB when no row qualifies.
         ''' </summary>
         Public Function LiDB_GetType79_34_39(ByVal strArtNo As String, ByVal CurrentLdim As Double) As TypeStructs.TYPE79_34_39
-            Dim gvar As New TypeStructs.TYPE79_34_39
+            Dim result As New TypeStructs.TYPE79_34_39
             ' Sorting by L ascending is what makes the single Read below return the shortest
             ' fitting length. Without the order, any qualifying row could come first.
             Dim strSQL As String = strSqlSelect(strArtNo) & " and ((L*1) >= " & CurrentLdim.ToString(System.Globalization.CultureInfo.InvariantCulture) & ") order by L"
             Using tmpCommand As DbCommand = CreateDbCommandObject(strSQL)
                 Using dataReader As DbDataReader = CreateDbDataReader(tmpCommand)
                     If dataReader.Read Then
-                        gvar.l = dataReader("l")
-                        gvar.TypNr = dataReader("TypNr")
+                        result.l = dataReader("l")
+                        result.TypNr = dataReader("TypNr")
                         ' Null catalog texts become empty strings. The dimension columns below are
                         ' assigned without a null check.
                         If IsDBNull(dataReader("CAT_METRIC")) Then
-                            gvar.CAT_METRIC = "" ' for (System.String)
+                            result.CAT_METRIC = "" ' for (System.String)
                         Else
-                            gvar.CAT_METRIC = dataReader("CAT_METRIC")
+                            result.CAT_METRIC = dataReader("CAT_METRIC")
                         End If
                         If IsDBNull(dataReader("CAT_IMPERIAL")) Then
-                            gvar.CAT_IMPERIAL = "" ' for (System.String)
+                            result.CAT_IMPERIAL = "" ' for (System.String)
                         Else
-                            gvar.CAT_IMPERIAL = dataReader("CAT_IMPERIAL")
+                            result.CAT_IMPERIAL = dataReader("CAT_IMPERIAL")
                         End If
                         If IsDBNull(dataReader("IS_NUCLEAR")) Then
-                            gvar.IS_NUCLEAR = "" ' for (System.String)
+                            result.IS_NUCLEAR = "" ' for (System.String)
                         Else
-                            gvar.IS_NUCLEAR = dataReader("IS_NUCLEAR")
+                            result.IS_NUCLEAR = dataReader("IS_NUCLEAR")
                         End If
 
-                        gvar.l = dataReader("l")
-                        gvar.U = dataReader("U")
-                        gvar.w = dataReader("w")
-                        gvar.s = dataReader("s")
-                        gvar.B = dataReader("B")
-                        gvar.e = dataReader("e")
+                        result.l = dataReader("l")
+                        result.U = dataReader("U")
+                        result.w = dataReader("w")
+                        result.s = dataReader("s")
+                        result.B = dataReader("B")
+                        result.e = dataReader("e")
 
-                        gvar.r = dataReader("r")
-                        gvar.c = dataReader("c")
-                        gvar.v = dataReader("v")
-                        gvar.t = dataReader("t")
+                        result.r = dataReader("r")
+                        result.c = dataReader("c")
+                        result.v = dataReader("v")
+                        result.t = dataReader("t")
 
-                        gvar.P = dataReader("P")
-                        gvar.Q = dataReader("Q")
+                        result.P = dataReader("P")
+                        result.Q = dataReader("Q")
 
-                        Return gvar
+                        Return result
                     Else
-                        gvar = Nothing
+                        result = Nothing
                         ' The message carries the full SQL text, so the failing article and length
                         ' can be reproduced from the error alone.
                         Dim strText As String =

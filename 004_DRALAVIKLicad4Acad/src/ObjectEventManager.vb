@@ -79,7 +79,7 @@ Public Class ObjectEventManager
                 If rb IsNot Nothing Then
                     Dim oid As ObjectId = New ObjectId()
                     Dim hangmarkstring As String = ""
-                    Dim image2iFoundOnXData As Integer = -1
+                    Dim licadOleIndex As Integer = -1
 
                     Try
                         If rb IsNot Nothing Then
@@ -105,15 +105,15 @@ Public Class ObjectEventManager
 
                                 ' The loop stops as soon as the mark is read, so "LICAD_OLE"
                                 ' counts only when it appears before the mark.
-                                If image2iFoundOnXData = -1 And v.TypeCode = 1000 Then
+                                If licadOleIndex = -1 And v.TypeCode = 1000 Then
                                     If v.Value.ToString = "LICAD_OLE" Then
-                                        image2iFoundOnXData = i2
+                                        licadOleIndex = i2
                                     End If
                                 End If
                             Next
 
                             'add the OLE object only if the ole index and the hangermark string are filled
-                            If image2iFoundOnXData <> -1 And Not IsNothing(oid) And hangmarkstring <> "" Then
+                            If licadOleIndex <> -1 And Not IsNothing(oid) And hangmarkstring <> "" Then
                                 ' Duplicates are not filtered. An object erased, restored and
                                 ' erased again is added twice.
                                 m_oids.Add(New KeyValuePair(Of ObjectId, String)(oid, hangmarkstring))

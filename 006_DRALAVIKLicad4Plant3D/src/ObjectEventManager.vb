@@ -59,28 +59,28 @@ Public Class ObjectEventManager
 
                 If Not oemXDataBuffer Is Nothing Then
                     Dim oemOid As New ObjectId
-                    Dim oemId As String = ""
+                    Dim oemHangermark As String = ""
                     ' Actually OLE is not inserted as visible, but the 1000 string is still used for indicating the related LICAD_OLE
                     Dim oemOLEIndex As Integer = -1
                     Try
                         If oemXDataBuffer IsNot Nothing Then
-                            Dim oemLICAD_INDEX As Integer = -1
+                            Dim oemHangermarkIndex As Integer = -1
                             Dim oemTypedValueCount As Integer = -1
                             Dim tva() As TypedValue = oemXDataBuffer.AsArray()
                             For Each tv As TypedValue In tva
                                 oemTypedValueCount += 1
 
-                                If oemLICAD_INDEX = -1 And tv.TypeCode = CInt(DxfCode.ExtendedDataAsciiString) Then
+                                If oemHangermarkIndex = -1 And tv.TypeCode = CInt(DxfCode.ExtendedDataAsciiString) Then
                                     If tv.Value.ToString = "Hangermark" Then
-                                        oemLICAD_INDEX = oemTypedValueCount
+                                        oemHangermarkIndex = oemTypedValueCount
                                     End If
                                 End If
                                 ' The mark is the ASCII string directly after "Hangermark". With
                                 ' strings "LICAD_OLE", "Hangermark", "A12" at positions 0 to 2,
                                 ' the mark is "A12".
-                                If oemLICAD_INDEX + 1 = oemTypedValueCount And tv.TypeCode = CInt(DxfCode.ExtendedDataAsciiString) Then
+                                If oemHangermarkIndex + 1 = oemTypedValueCount And tv.TypeCode = CInt(DxfCode.ExtendedDataAsciiString) Then
                                     oemOid = e.DBObject.ObjectId
-                                    oemId = CType(tv.Value, String)
+                                    oemHangermark = CType(tv.Value, String)
                                     ' Scanning stops here, so "LICAD_OLE" is found only if it
                                     ' comes before the mark.
                                     Exit For
@@ -92,8 +92,8 @@ Public Class ObjectEventManager
                                 End If
 
                             Next
-                            If Not oemOLEIndex = -1 And Not IsNothing(oemOid) And Not oemId = "" Then
-                                m_oids.Add(New KeyValuePair(Of ObjectId, String)(oemOid, oemId))
+                            If Not oemOLEIndex = -1 And Not IsNothing(oemOid) And Not oemHangermark = "" Then
+                                m_oids.Add(New KeyValuePair(Of ObjectId, String)(oemOid, oemHangermark))
                             End If
                         End If
                     Catch ex As System.Exception
