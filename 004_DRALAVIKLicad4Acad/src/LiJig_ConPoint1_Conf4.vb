@@ -159,18 +159,18 @@ Public Class LiJig_ConPoint1_Conf4
                 Dim SupportHeight As Double = p1LocSys.Z
                 ' The support is symmetric about the pipe centre, so the width is twice the
                 ' lateral offset. Example: local Y = -150 gives a width of 300.
-                Dim SupportEdim As Double = Math.Abs(p1LocSys.Y) * 2.0
+                Dim SupportWidth As Double = Math.Abs(p1LocSys.Y) * 2.0
                 Dim tipStr As String = "F0"
                 ' A scale factor of 1.0 means drawing units are millimetres, so whole numbers
                 ' are shown. Any other unit shows three decimals.
                 If m_scaleFactor_MM2AcadUnits = 1.0 Then
                     SupportHeight = Math.Round(SupportHeight)
-                    SupportEdim = Math.Round(SupportEdim)
+                    SupportWidth = Math.Round(SupportWidth)
                 Else
                     tipStr = "F3"
                 End If
                 e.AppendToolTipText(String.Format("Support information: Height = {0} / Width = {1}", _
-                        SupportHeight.ToString(tipStr), SupportEdim.ToString(tipStr)))
+                        SupportHeight.ToString(tipStr), SupportWidth.ToString(tipStr)))
 
             Catch ex As System.Exception
                 ' Errors are only logged, so a failing tooltip never interrupts the pick.
@@ -423,13 +423,13 @@ Public Class LiJig_ConPoint2_Conf4
                 ' follows the cursor.
                 Dim SupportHeight1 As Double = m_SupportEdim
                 Dim SupportHeight2 As Double = p1LocSys.Z
-                Dim SupportEdim As Double = m_width
+                Dim SupportWidth As Double = m_width
                 Dim tipStr As String = "F0"
 
                 If m_scaleFactor_MM2AcadUnits = 1.0 Then
                     SupportHeight1 = Math.Round(SupportHeight1)
                     SupportHeight2 = Math.Round(SupportHeight2)
-                    SupportEdim = Math.Round(SupportEdim)
+                    SupportWidth = Math.Round(SupportWidth)
                 Else
                     tipStr = "F3"
                 End If
@@ -437,7 +437,7 @@ Public Class LiJig_ConPoint2_Conf4
                 e.AppendToolTipText(String.Format( _
                         "Support information: Height 2 = {0} / Width = {1} / Height 1 = {2}", _
                         SupportHeight2.ToString(tipStr), _
-                        SupportEdim.ToString(tipStr), _
+                        SupportWidth.ToString(tipStr), _
                         SupportHeight1.ToString(tipStr)))
 
             Catch ex As System.Exception

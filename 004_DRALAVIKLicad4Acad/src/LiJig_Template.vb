@@ -372,8 +372,8 @@ Public MustInherit Class LiJig_Template
             Dim Point_04 As New Point3d(0, -Point_03.Y, Point_03.Z)
             ' This point mirrors Point_02 across the vertical axis, at y = -150 mm and z = -250
             ' mm.
-            Dim Point_03mir As New Point3d(0, -Point_02.Y, Point_02.Z)
-            Dim Point_02mir As New Point3d(0, -Point_01.Y, Point_01.Z)
+            Dim Point_02mir As New Point3d(0, -Point_02.Y, Point_02.Z)
+            Dim Point_01mir As New Point3d(0, -Point_01.Y, Point_01.Z)
 
             ' The bar spans y = -500 to +500 mm and z = -450 to -550 mm.
             Dim Point_05 As New Point3d(0, -m_width / 2, Point_03.Z)
@@ -389,8 +389,8 @@ Public MustInherit Class LiJig_Template
             colEntsJig.Add(NewLine(Point_01, Point_02, m_ClampColor))
             colEntsJig.Add(NewLine(Point_02, Point_03, m_ClampColor))
             colEntsJig.Add(NewLine(Point_03, Point_04, m_ClampColor))
-            colEntsJig.Add(NewLine(Point_04, Point_03mir, m_ClampColor))
-            colEntsJig.Add(NewLine(Point_03mir, Point_02mir, m_ClampColor))
+            colEntsJig.Add(NewLine(Point_04, Point_02mir, m_ClampColor))
+            colEntsJig.Add(NewLine(Point_02mir, Point_01mir, m_ClampColor))
 
 
             colEntsJig.Add(NewLine(Point_05, Point_06, m_TrapezeColor))
@@ -432,11 +432,11 @@ Public MustInherit Class LiJig_Template
         Try
             ' This is the sign of m_width: 1 when positive, -1 when negative, NaN when zero. It
             ' keeps Point_1V_3 on the same side as Point_1V_1. A 1000 mm width gives 1.
-            Dim BuildDir As Double = Math.Abs(m_width) / m_width
+            Dim widthSign As Double = Math.Abs(m_width) / m_width
             Dim Point_1V_1 As New Point3d(0, m_width / 2, 0)
             ' With radius 150 mm this z is -56.25 mm, and -112.5 mm at Point_1V_3.
             Dim Point_1V_2 As New Point3d(0, Point_1V_1.Y, -(3 / 8 * m_DrawPipeDia / 2))
-            Dim Point_1V_3 As New Point3d(0, m_DrawPipeDia / 2 * BuildDir, -(3 / 4 * m_DrawPipeDia / 2))
+            Dim Point_1V_3 As New Point3d(0, m_DrawPipeDia / 2 * widthSign, -(3 / 4 * m_DrawPipeDia / 2))
             Dim Point_1V_4 As New Point3d(0, -Point_1V_3.Y, Point_1V_3.Z)
             Dim Point_1V_2mir As New Point3d(0, -Point_1V_2.Y, Point_1V_2.Z)
             Dim Point_1V_1mir As New Point3d(0, -Point_1V_1.Y, Point_1V_1.Z)
@@ -488,8 +488,8 @@ Public MustInherit Class LiJig_Template
             Dim Point_02 As New Point3d(0, m_DrawPipeDia / 2, -m_DrawPipeDia / 2 - 100 * m_scaleFactor_MM2AcadUnits)
             Dim Point_03 As New Point3d(0, Point_02.Y, -m_DrawPipeDia / 2 - 300 * m_scaleFactor_MM2AcadUnits)
             Dim Point_04 As New Point3d(0, -Point_03.Y, Point_03.Z)
-            Dim Point_03mir As New Point3d(0, -Point_02.Y, Point_02.Z)
-            Dim Point_02mir As New Point3d(0, -Point_01.Y, Point_01.Z)
+            Dim Point_02mir As New Point3d(0, -Point_02.Y, Point_02.Z)
+            Dim Point_01mir As New Point3d(0, -Point_01.Y, Point_01.Z)
 
             Dim Point_05 As New Point3d(0, +m_width / 2, Point_03.Z)
             Dim Point_06 As New Point3d(0, Point_05.Y, Point_05.Z - 100 * m_scaleFactor_MM2AcadUnits)
@@ -512,8 +512,8 @@ Public MustInherit Class LiJig_Template
             colEntsJig.Add(NewLine(Point_01, Point_02, m_ClampColor))
             colEntsJig.Add(NewLine(Point_02, Point_03, m_ClampColor))
             colEntsJig.Add(NewLine(Point_03, Point_04, m_ClampColor))
-            colEntsJig.Add(NewLine(Point_04, Point_03mir, m_ClampColor))
-            colEntsJig.Add(NewLine(Point_03mir, Point_02mir, m_ClampColor))
+            colEntsJig.Add(NewLine(Point_04, Point_02mir, m_ClampColor))
+            colEntsJig.Add(NewLine(Point_02mir, Point_01mir, m_ClampColor))
 
 
             colEntsJig.Add(NewLine(Point_05, Point_06, m_TrapezeColor))
