@@ -144,7 +144,6 @@ Class AdminCheck
     ''' </summary>
     Public Shared Function IsRunningAsAdmin() As Boolean
 
-        'ACAD02000665 begin
         '' This routine returns TRUE if user is an Administrator AND running in an elevated TRUST
         '' LEVEL. This is unique to the VB.NET language because the compiler leverages the fact
         '' that this routine lives in our MAIN module and thus the string parameter
@@ -166,7 +165,6 @@ Class AdminCheck
         ' Only set on the administrator branch; the other branches return directly.
         Dim result As Boolean        ' intermediate result
 
-        'ACAD02000665 begin
         '' We test "CanElevate" state to determine whether a DUCK is running for being what it looks like
         '' or - FAIL for a duck that presents itself as a duck but is - no duck.
         Dim blIsAdmin As Boolean = IsRunningAsAdmin()
@@ -220,7 +218,6 @@ Class AdminCheck
             ' Major version 5 or lower has no UAC, so the administrator check alone decides.
             Return blIsAdmin
         End If
-        'ACAD02000665 end
 
         ' used to intermediately store the function state
         Return result
@@ -233,7 +230,6 @@ Class AdminCheck
         Return CanElevateToAdmin() And Not IsRunningAsAdmin()
     End Function
 
-    'ACAD02001070 begin
     Public Shared Sub SetPrivilege(ByVal PrivilegeName As String, ByVal EnablePrivilege As Boolean)
         ' Set the specified privilege value for the process token.
 
@@ -305,6 +301,5 @@ Class AdminCheck
             Call CloseHandle(tokenHandle)
         End Try
     End Sub
-    'ACAD02001070 end
 
 End Class

@@ -262,7 +262,7 @@ Public Class Commands
             ' i.e. help entries were not UNLOCKED and thus ended in a DEADLOCK with a simultaneously running 
             ' modeless session Piping Support insertion dialog reading on tihs cahced table
 
-            CheckSettings.CheckDoc4DralavikSupportLayer(False) ' ACAD02001032 Change
+            CheckSettings.CheckDoc4DralavikSupportLayer(False)
 
             '------ Is dwg a Plant3D dwg?
             If IsDwgOk4PlugIn() = False Then Exit Sub

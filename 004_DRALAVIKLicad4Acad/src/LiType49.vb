@@ -271,7 +271,6 @@ Module LiType49
                 LiRohrDM = DimDataDb.GetLiRohrDMFromClampNo(strLiArtikel)
             End If
 
-            'Bug 782
             If InStr(strLiArtikel, "G") > 0 Then
                 ' This applies only to articles containing "G". When vFF exceeds 75 % of E1 it is
                 ' cut to 67 %. Example: E1 = 100 and vFF = 80 give a ratio of 0.8 and a new vFF of

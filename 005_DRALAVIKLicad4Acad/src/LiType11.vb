@@ -30,7 +30,7 @@ Friend Module LiType11
 
             'moving the part
             TransformObjFuncs.MoveObject(solidType11, 0, 0, mZoffset + DimE_Typ11)
-            'N10019 --> -DimE_Typ11 Type11 = 11TTSP0000E0000
+            '-DimE_Typ11 Type11 = 11TTSP0000E0000
             'Stuetzenbacke TYP 71
             solidType71.BooleanOperation(BooleanOperationType.BoolUnite, solidType11)
             ' Only the union in solidType71 survives, and the merged type 11 solid is released.
@@ -55,10 +55,10 @@ Friend Module LiType11
     '***********************************************************************
     Public Function Li11(ByVal strLiArtikel As String) As Solid3d
         'variables definition
-        Dim SolidPart1 As Solid3d       ' N10003
-        Dim SolidPart2 As Solid3d       ' N10003
+        Dim SolidPart1 As Solid3d
+        Dim SolidPart2 As Solid3d
         ' Eight outline points for the legs, reused afterwards for the smaller profiles.
-        Dim closedVectList(7) As TypeDefs.Vector   ' N10003
+        Dim closedVectList(7) As TypeDefs.Vector
 
         'DimValue definition 
         Dim knownDimValue As TypeStructs.TYPE11
@@ -103,7 +103,7 @@ Friend Module LiType11
         'Legs
         SolidPart1 = Draw3Dobjects.PlaSurProj(8, closedVectList, knownDimValue.d)
 
-        'N10003 --> Anlaufstutzen
+        'Anlaufstutzen
         closedVectList(0).x = 0
         closedVectList(0).y = 0
         ' The stub starts where the legs end at z = x - h and runs F downwards.
@@ -116,7 +116,7 @@ Friend Module LiType11
         SolidPart1.BooleanOperation(BooleanOperationType.BoolUnite, SolidPart2)
         SolidPart2.Dispose()
 
-        'N10003 --> Einschnitt
+        'Einschnitt
         closedVectList(0).x = -knownDimValue.g / 2
         closedVectList(0).y = -knownDimValue.c / 2
         closedVectList(0).z = knownDimValue.x - knownDimValue.h - knownDimValue.F
@@ -157,7 +157,7 @@ Friend Module LiType11
         SolidPart1.BooleanOperation(BooleanOperationType.BoolUnite, SolidPart2)
         SolidPart2.Dispose()
 
-        'N10003 --> Bohrung vorne
+        'Bohrung vorne
         closedVectList(0).x = 0
         closedVectList(0).y = knownDimValue.z / 2
         closedVectList(0).z = knownDimValue.x - knownDimValue.h
