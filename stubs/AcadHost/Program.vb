@@ -32,7 +32,7 @@ Module Program
         ' The .NET Framework (the CAD host's runtime) gives the ProcessExit handlers 2 seconds in all and then ends the
         ' process; Mono waits for them without end. So the host ends the process itself (exit code 0) if they have not
         ' ended by then. A plug-in's library can hang there: FirebirdClient's pool cleanup detaches on a thread-pool thread
-        ' whose errno a garbage collection's suspend signal left at EINTR, and Firebird 3.0.11 (its issue #8416, mended in
+        ' whose errno a garbage collection's suspend signal left at EINTR, and Firebird 3.0.11 (a fault mended in
         ' 3.0.13) then loops for ever on fstat in openCreateSharedFile.
         Dim limit As New Thread(Sub()
                                     Thread.Sleep(2000)
