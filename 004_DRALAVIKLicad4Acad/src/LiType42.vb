@@ -504,7 +504,7 @@ Module LiType42
         ' schiene mit 5 ausschneiden
 
         objHlp = objSol.Clone()
-        RotateObjectAboutZ(objHlp, 180 / 180 * Math.PI)
+        RotateObjectAboutZ(objHlp, Math.PI)
         objSol.BooleanOperation(BooleanOperationType.BoolUnite, objHlp)
         objHlp.Dispose()
 

@@ -182,7 +182,7 @@ Module LiType54
 
         PlaS3 = PlaS2.Clone
         ' The half-turn copy about Z forms the web on the opposite side.
-        RotateObjectAboutZ(PlaS3, 3.141592653589793)
+        RotateObjectAboutZ(PlaS3, PI)
         PlaS1.BooleanOperation(BooleanOperationType.BoolUnite, PlaS2)
         PlaS2.Dispose()
         PlaS1.BooleanOperation(BooleanOperationType.BoolUnite, PlaS3)
@@ -304,7 +304,7 @@ Module LiType54
         PlaS2 = PlaSurProjFromFaceDef(ent, type54_19.l, "XZ")
 
         PlaS3 = PlaS2.Clone
-        RotateObjectAboutZ(PlaS3, 3.141592653589793)
+        RotateObjectAboutZ(PlaS3, PI)
         PlaS1.BooleanOperation(BooleanOperationType.BoolUnite, PlaS2)
         PlaS1.BooleanOperation(BooleanOperationType.BoolUnite, PlaS3)
         PlaS2.Dispose()
@@ -343,7 +343,7 @@ Module LiType54
         MoveObject(Solid0, MovPt.x, MovPt.y, MovPt.z)
 
         Solid1 = Solid0.Clone
-        RotateObjectAboutZ(Solid1, 3.141592653589793)
+        RotateObjectAboutZ(Solid1, PI)
         Solid0.BooleanOperation(BooleanOperationType.BoolUnite, Solid1)
         Solid1.Dispose()
 
@@ -385,7 +385,7 @@ Module LiType54
         MoveObject(Solid0, MovPt.x, MovPt.y, MovPt.z)
 
         Solid1 = Solid0.Clone
-        RotateObjectAboutZ(Solid1, 3.141592653589793)
+        RotateObjectAboutZ(Solid1, PI)
         Solid0.BooleanOperation(BooleanOperationType.BoolUnite, Solid1)
         Solid1.Dispose()
 
@@ -424,7 +424,7 @@ Module LiType54
         MoveObject(Solid0, MovPt.x, MovPt.y, MovPt.z)
 
         Solid1 = Solid0.Clone
-        RotateObjectAboutZ(Solid1, 3.141592653589793)
+        RotateObjectAboutZ(Solid1, PI)
         Solid0.BooleanOperation(BooleanOperationType.BoolUnite, Solid1)
         Solid1.Dispose()
 
