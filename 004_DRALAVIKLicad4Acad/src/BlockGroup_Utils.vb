@@ -193,7 +193,7 @@ Friend Module BlockGroup_Utils
                 ' absent leaves its default: "" for PartNo and 0 for the dimensions, so that
                 ' suffix is left out of the name.
                 Do While xdataenum.MoveNext
-                    If xdataenum.Current.TypeCode = 1000 Then ' 1000 = String
+                    If xdataenum.Current.TypeCode = DxfCode.ExtendedDataAsciiString Then
                         If xdataenum.Current.Value = "PartNo" Then
                             xdataenum.MoveNext()
                             PartNo = xdataenum.Current.Value
@@ -512,10 +512,10 @@ Friend Module BlockGroup_Utils
                                 Dim curTypedValueValue As Object = curTypedValue.Value
                                 LogAndPrint("TypedVale [" & curTypedValueTypeCode.ToString & ", " & curTypedValueValue.ToString & "]")
 
-                                ' 1001 is the xdata group code for the registered application
-                                ' name. Any such entry equal to DRALAVIK_SUPPORT is enough.
-                                If curTypedValueTypeCode = 1001 Then
-                                    If curTypedValueValue.ToString = "DRALAVIK_SUPPORT" Then
+                                ' Any registered application name equal to DRALAVIK_SUPPORT is
+                                ' enough.
+                                If curTypedValueTypeCode = DxfCode.ExtendedDataRegAppName Then
+                                    If curTypedValueValue.ToString = xDataFuncs.SUPPORT_APP Then
                                         LogAndPrint(">>>>>>>>>> APPLICATION NAME 'DRALAVIK_SUPPORT' FOUND !!! <<<<<<<<<<<<")
                                         BlockIsOk = True
                                     End If
@@ -550,8 +550,8 @@ Friend Module BlockGroup_Utils
                     Dim curTypedValueValue As Object = curTypedValue.Value
                     LogAndPrint("TypedVale [" & curTypedValueTypeCode.ToString & ", " & curTypedValueValue.ToString & "]")
 
-                    If curTypedValueTypeCode = 1001 Then
-                        If curTypedValueValue.ToString = "DRALAVIK_PART" Then
+                    If curTypedValueTypeCode = DxfCode.ExtendedDataRegAppName Then
+                        If curTypedValueValue.ToString = xDataFuncs.PART_APP Then
                             LogAndPrint(">>>>>>>>>> APPLICATION NAME 'DRALAVIK_PART' FOUND !!! <<<<<<<<<<<<")
                             BlockIsOk = True
                         End If

@@ -93,11 +93,11 @@ Public Class ObjectEventManager
                             ' and the mark is read at 3.
                             For Each v As TypedValue In tv
                                 i2 = i2 + 1
-                                If i1 = -1 And v.TypeCode = 1000 Then
+                                If i1 = -1 And v.TypeCode = DxfCode.ExtendedDataAsciiString Then
                                     If v.Value.ToString = "Hangermark" Then i1 = i2
                                 End If
 
-                                If i1 + 1 = i2 And v.TypeCode = 1000 Then
+                                If i1 + 1 = i2 And v.TypeCode = DxfCode.ExtendedDataAsciiString Then
                                     oid = e.DBObject.ObjectId
                                     hangmarkstring = CType(v.Value, String)
                                     Exit For
@@ -105,7 +105,7 @@ Public Class ObjectEventManager
 
                                 ' The loop stops as soon as the mark is read, so "LICAD_OLE"
                                 ' counts only when it appears before the mark.
-                                If licadOleIndex = -1 And v.TypeCode = 1000 Then
+                                If licadOleIndex = -1 And v.TypeCode = DxfCode.ExtendedDataAsciiString Then
                                     If v.Value.ToString = "LICAD_OLE" Then
                                         licadOleIndex = i2
                                     End If

@@ -240,10 +240,10 @@ Public Class SupportDef
                                         ' = 2 the mark is "H-12". XData begins with a 1001
                                         ' application name, so while index is still -1 the first
                                         ' slot cannot match the second test.
-                                        If (index = -1) And (TV.TypeCode = 1000) AndAlso (TV.Value.ToString = "Hangermark") Then
+                                        If (index = -1) And (TV.TypeCode = DxfCode.ExtendedDataAsciiString) AndAlso (TV.Value.ToString = "Hangermark") Then
                                             index = i
                                         End If
-                                        If (index + 1 = i) And (TV.TypeCode = 1000) Then
+                                        If (index + 1 = i) And (TV.TypeCode = DxfCode.ExtendedDataAsciiString) Then
                                             sHangerMarkNo = TV.Value.ToString
                                             Exit For
                                         End If
@@ -410,25 +410,25 @@ Public Class SupportDef
                                         For Each TV As TypedValue In xd.AsArray()
                                             i += 1
                                             ' Search for Pipecenter and conpt1
-                                            If (index = -1) And (TV.TypeCode = 1000) AndAlso (TV.Value.ToString = "PipeCenter") Then
+                                            If (index = -1) And (TV.TypeCode = DxfCode.ExtendedDataAsciiString) AndAlso (TV.Value.ToString = "PipeCenter") Then
                                                 index = i
                                             End If
-                                            If (index + 1 = i) And (TV.TypeCode = 1010) Then
+                                            If (index + 1 = i) And (TV.TypeCode = DxfCode.ExtendedDataXCoordinate) Then
                                                 PipeCenterPt = TV.Value
                                                 PipeCenterPt = factor * PipeCenterPt
                                             End If
 
-                                            If (indexConPt1 = -1) And (TV.TypeCode = 1000) AndAlso (TV.Value.ToString = "ConPt1") Then
+                                            If (indexConPt1 = -1) And (TV.TypeCode = DxfCode.ExtendedDataAsciiString) AndAlso (TV.Value.ToString = "ConPt1") Then
                                                 indexConPt1 = i
                                             End If
-                                            If (indexConPt1 + 1 = i) And (TV.TypeCode = 1010) Then
+                                            If (indexConPt1 + 1 = i) And (TV.TypeCode = DxfCode.ExtendedDataXCoordinate) Then
                                                 ConPt = TV.Value
                                                 ConPt = factor * ConPt
                                             End If
-                                            If (indexConPt2 = -1) And (TV.TypeCode = 1000) AndAlso (TV.Value.ToString = "ConPt2") Then
+                                            If (indexConPt2 = -1) And (TV.TypeCode = DxfCode.ExtendedDataAsciiString) AndAlso (TV.Value.ToString = "ConPt2") Then
                                                 indexConPt2 = i
                                             End If
-                                            If (indexConPt2 + 1 = i) And (TV.TypeCode = 1010) Then
+                                            If (indexConPt2 + 1 = i) And (TV.TypeCode = DxfCode.ExtendedDataXCoordinate) Then
                                                 ConPt2 = TV.Value
                                                 ConPt2 = factor * ConPt2
                                             End If
