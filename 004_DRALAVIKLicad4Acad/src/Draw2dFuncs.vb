@@ -9,8 +9,7 @@ Module Draw2dFuncs
     ''' The line is returned without being added to a database; the caller must append it.
     ''' </summary>
     Public Function CreateLine(p1 As TypeDefs.Vector, p2 As TypeDefs.Vector, Optional AxisToExtrude As String = "X") As Autodesk.AutoCAD.DatabaseServices.Entity
-        Dim rtLine As New Line(New Point3d(p1.x, p1.y, p1.z), New Point3d(p2.x, p2.y, p2.z))
-        CreateLine = CType(rtLine, Autodesk.AutoCAD.DatabaseServices.Entity)
+        CreateLine = New Line(New Point3d(p1.x, p1.y, p1.z), New Point3d(p2.x, p2.y, p2.z))
     End Function
 
     ''' <summary>
@@ -30,8 +29,7 @@ Module Draw2dFuncs
         Else
             Normal = Vector3d.ZAxis
         End If
-        Dim rtArc As New Arc(New Point3d(cp.x, cp.y, cp.z), Normal, radius, startAngle, endAngle)
-        CreateArc = CType(rtArc, Autodesk.AutoCAD.DatabaseServices.Entity)
+        CreateArc = New Arc(New Point3d(cp.x, cp.y, cp.z), Normal, radius, startAngle, endAngle)
     End Function
 
 End Module

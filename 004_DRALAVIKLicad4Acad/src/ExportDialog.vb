@@ -37,7 +37,7 @@ Public Class ExportDialog
     Private Sub changeImage()
         Dim currentDataRow As DataRowView = cbType.SelectedItem
         For i3 As Integer = LBound(ImageResourceNames, 2) To UBound(ImageResourceNames, 2)
-            If ImageResourceNames(0, i3) = CStr(currentDataRow.Row("TypSchluessel").ToString) Then
+            If ImageResourceNames(0, i3) = currentDataRow.Row("TypSchluessel").ToString Then
                 If cbType71_72.Visible = False Then
                     PictureBox1.Image = ImageResourceNames(2, i3)
                     Exit For

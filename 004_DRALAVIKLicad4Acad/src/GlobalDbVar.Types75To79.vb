@@ -40,7 +40,7 @@ Partial Module GlobalDbVar
                             .s = CDbl(objReader("s"))     ' thickness of material
                         End With
                     Else
-                        LiDB_GetType75 = CType(Nothing, TypeStructs.TYPE75)
+                        LiDB_GetType75 = Nothing
                         ' Taking the name from reflection keeps the message correct if this block
                         ' is reused in another lookup. CommandText is read here while the command
                         ' is still inside its Using block.
@@ -92,7 +92,7 @@ Partial Module GlobalDbVar
                             .k5 = CDbl(objReader("k5"))
                         End With
                     Else
-                        LiDB_GetType760 = CType(Nothing, TypeStructs.TYPE760)
+                        LiDB_GetType760 = Nothing
                         Dim strFunctionName As String = Reflection.MethodBase.GetCurrentMethod.Name
                         Throw New EPart3DdataDB("Function " & strFunctionName & ": " & "Part " & strArtNo & " not found in data table ! " & vbCrLf & _
                                           "SQL : """ & objCommand.CommandText & """")
@@ -145,7 +145,7 @@ Partial Module GlobalDbVar
                             .k5 = CDbl(objReader("k5"))
                         End With
                     Else
-                        LiDB_GetType761 = CType(Nothing, TypeStructs.TYPE761)
+                        LiDB_GetType761 = Nothing
                         Dim strFunctionName As String = Reflection.MethodBase.GetCurrentMethod.Name
                         Throw New EPart3DdataDB("Function " & strFunctionName & ": " & "Part " & strArtNo & " not found in data table ! " & vbCrLf & _
                                           "SQL : """ & objCommand.CommandText & """")
@@ -190,7 +190,7 @@ Partial Module GlobalDbVar
                             .T = CDbl(objReader("T"))
                         End With
                     Else
-                        LiDB_GetType77 = CType(Nothing, TypeStructs.TYPE77)
+                        LiDB_GetType77 = Nothing
                         Dim strFunctionName As String = Reflection.MethodBase.GetCurrentMethod.Name
                         Throw New EPart3DdataDB("Function " & strFunctionName & ": " & "Part " & strArtNo & " not found in data table ! " & vbCrLf & _
                                           "SQL : """ & objCommand.CommandText & """")
@@ -204,7 +204,7 @@ Partial Module GlobalDbVar
         Public Function LiDB_GetType78(ByVal strArtNo As String, ByVal CurrentFlangeWidth As Double) As TypeStructs.TYPE78
             ' The result starts as the default record. It only reaches the caller when a row is
             ' found, because the missing case throws.
-            LiDB_GetType78 = CType(Nothing, TypeStructs.TYPE78)
+            LiDB_GetType78 = Nothing
             ' Only the first row is read, so with the ascending order this picks the smallest
             ' b_Beam that is at least CurrentFlangeWidth. For example, with rows of 100, 120 and
             ' 140 and a width of 110, the 120 row is returned. A width of exactly 120 also returns
@@ -256,7 +256,7 @@ Partial Module GlobalDbVar
                             .B_x = CDbl(objReader("B"))
                         End With
                     Else
-                        LiDB_GetType78 = CType(Nothing, TypeStructs.TYPE78)
+                        LiDB_GetType78 = Nothing
                         Dim strFunctionName As String = Reflection.MethodBase.GetCurrentMethod.Name
                         Throw New EPart3DdataDB("Function " & strFunctionName & ": " & "Part " & strArtNo & " not found in data table ! " & vbCrLf & _
                                           "SQL : """ & objCommand.CommandText & """")
@@ -268,7 +268,7 @@ Partial Module GlobalDbVar
         ' Returns the struct associated to the selected TypNr if the Beam database
         ' If the selected TypNr is not found raises an exception
         Public Function LiDB_GetType79_11(ByVal strArtNo As String, ByVal CurrentLdim As Double) As TypeStructs.TYPE79_11
-            LiDB_GetType79_11 = CType(Nothing, TypeStructs.TYPE79_11)
+            LiDB_GetType79_11 = Nothing
             ' The smallest Lmax that is at least CurrentLdim is used. With Lmax values of 500,
             ' 1000 and 1500 and a length of 800, the 1000 row is returned. A length above 1500
             ' finds no row and raises the not-found error, with the length shown in the SQL.
@@ -304,7 +304,7 @@ Partial Module GlobalDbVar
                             .e = CDbl(objReader("e"))
                         End With
                     Else
-                        LiDB_GetType79_11 = CType(Nothing, TypeStructs.TYPE79_11)
+                        LiDB_GetType79_11 = Nothing
                         Dim strFunctionName As String = Reflection.MethodBase.GetCurrentMethod.Name
                         Throw New EPart3DdataDB("Function " & strFunctionName & ": " & "Part " & strArtNo & " not found in data table ! " & vbCrLf & _
                                           "SQL : """ & objCommand.CommandText & """")
@@ -316,7 +316,7 @@ Partial Module GlobalDbVar
         ' Returns the struct associated to the selected TypNr if the Beam database
         ' If the selected TypNr is not found raises an exception
         Public Function LiDB_GetType79_15(ByVal strArtNo As String, ByVal CurrentLdim As Double) As TypeStructs.TYPE79_15
-            LiDB_GetType79_15 = CType(Nothing, TypeStructs.TYPE79_15)
+            LiDB_GetType79_15 = Nothing
             ' Like LiDB_GetType79_11, this picks the smallest Lmax not below CurrentLdim, and a
             ' length beyond the largest Lmax raises the not-found error.
             Dim strSqlCommand As String = strSqlSelect(strArtNo) & " and ((Lmax*1) >= " & CurrentLdim.ToString(System.Globalization.CultureInfo.InvariantCulture) & ") order by Lmax"
@@ -354,7 +354,7 @@ Partial Module GlobalDbVar
                             .T3PD = CDbl(objReader("T3PD"))
                         End With
                     Else
-                        LiDB_GetType79_15 = CType(Nothing, TypeStructs.TYPE79_15)
+                        LiDB_GetType79_15 = Nothing
                         Dim strFunctionName As String = Reflection.MethodBase.GetCurrentMethod.Name
                         Throw New EPart3DdataDB("Function " & strFunctionName & ": " & "Part " & strArtNo & " not found in data table ! " & vbCrLf & _
                                           "SQL : """ & objCommand.CommandText & """")
@@ -366,7 +366,7 @@ Partial Module GlobalDbVar
         ' Returns the struct associated to the selected TypNr if the Beam database
         ' If the selected TypNr is not found raises an exception
         Public Function LiDB_GetType79_19(ByVal strArtNo As String, ByVal CurrentLdim As Double) As TypeStructs.TYPE79_19
-            LiDB_GetType79_19 = CType(Nothing, TypeStructs.TYPE79_19)
+            LiDB_GetType79_19 = Nothing
             ' This picks the smallest Lmax not below CurrentLdim. Here Lmax is compared as it
             ' stands, without the *1 used by the sibling lookups.
             Dim strSqlCommand As String = strSqlSelect(strArtNo) & " and ( Lmax >= " & CurrentLdim.ToString(System.Globalization.CultureInfo.InvariantCulture) & ") order by Lmax"
@@ -394,7 +394,7 @@ Partial Module GlobalDbVar
                             .Lmax = CDbl(objReader("Lmax"))
                         End With
                     Else
-                        LiDB_GetType79_19 = CType(Nothing, TypeStructs.TYPE79_19)
+                        LiDB_GetType79_19 = Nothing
                         Dim strFunctionName As String = Reflection.MethodBase.GetCurrentMethod.Name
                         Throw New EPart3DdataDB("Function " & strFunctionName & ": " & "Part " & strArtNo & " not found in data table ! " & vbCrLf & _
                                           "SQL : """ & objCommand.CommandText & """")
@@ -406,7 +406,7 @@ Partial Module GlobalDbVar
         ' Returns the struct associated to the selected TypNr if the Beam database
         ' If the selected TypNr is not found raises an exception
         Public Function LiDB_GetType79_37(ByVal strArtNo As String, ByVal CurrentLdim As Double) As TypeStructs.TYPE79_37
-            LiDB_GetType79_37 = CType(Nothing, TypeStructs.TYPE79_37)
+            LiDB_GetType79_37 = Nothing
             ' This picks the smallest Lmax not below CurrentLdim, and a length beyond the largest
             ' Lmax raises the not-found error.
             Dim strSqlCommand As String = strSqlSelect(strArtNo) & " and ((Lmax*1) >= " & CurrentLdim.ToString(System.Globalization.CultureInfo.InvariantCulture) & ") order by Lmax"
@@ -438,7 +438,7 @@ Partial Module GlobalDbVar
                             .s = CDbl(objReader("s"))
                         End With
                     Else
-                        LiDB_GetType79_37 = CType(Nothing, TypeStructs.TYPE79_37)
+                        LiDB_GetType79_37 = Nothing
                         Dim strFunctionName As String = Reflection.MethodBase.GetCurrentMethod.Name
                         Throw New EPart3DdataDB("Function " & strFunctionName & ": " & "Part " & strArtNo & " not found in data table ! " & vbCrLf & _
                                           "SQL : """ & objCommand.CommandText & """")

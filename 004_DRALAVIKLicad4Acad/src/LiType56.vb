@@ -252,7 +252,7 @@ Module LiType56
             plvertices(2).z = Math.Abs(GlobalVars.LiEMass) - ltypeDeckenschelle.d / 2 * Math.Cos(head)
             plvertices(3) = plvertices(2)
             plvertices(3).y = plvertices(3).y - ltypeDeckenschelle.s
-            plvertices(3).z = Math.Abs(GlobalVars.LiEMass) - ltypeDeckenschelle.d / 2 * Math.Cos(CType(phiP, Double))
+            plvertices(3).z = Math.Abs(GlobalVars.LiEMass) - ltypeDeckenschelle.d / 2 * Math.Cos(phiP)
             plvertices(4) = plvertices(3)
             plvertices(4).z = plvertices(0).z + ltypeDeckenschelle.s
             plvertices(5) = plvertices(4)

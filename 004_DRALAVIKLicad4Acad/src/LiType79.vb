@@ -9,7 +9,7 @@ Module LiType79
 		' A non-digit sixth character, or a code shorter than six characters, makes CType throw
 		' here. Only digits 1, 4, 5, 7 and 9 reach a builder; all others show the message and
 		' return Nothing.
-		Select Case CType(Mid(strLiArtikel, 6, 1), Integer) - CType("0", Integer)
+		Select Case CType(Mid(strLiArtikel, 6, 1), Integer)
 			Case 1
 				Li79 = Li_79_11(strLiArtikel)
 			Case 4
