@@ -103,8 +103,7 @@ Friend Class AdminCheck
     ''' here build on this.
     ''' </summary>
     Public Shared Function IsRunningAsAdmin() As Boolean
-        Dim blnIsAdmin As Boolean = My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator)
-        Return blnIsAdmin
+        Return My.User.IsInRole(Microsoft.VisualBasic.ApplicationServices.BuiltInRole.Administrator)
     End Function
 
     ''' <summary>

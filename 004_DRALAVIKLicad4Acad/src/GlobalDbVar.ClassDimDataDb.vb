@@ -117,14 +117,12 @@ Partial Module GlobalDbVar
                                                        ByVal Packet_Size As Integer,
                                                        ByVal ServerType As Char) As String
 
-            Dim strRet As String
-            strRet = String.Format("User={0};Password={1};Database={2};Dialect={3};ServerType={4}",
+            Return String.Format("User={0};Password={1};Database={2};Dialect={3};ServerType={4}",
                                     User,
                                     Password,
                                     Database,
                                     Dialect,
                                     ServerType)
-            Return strRet
         End Function
 
         ''' <summary>

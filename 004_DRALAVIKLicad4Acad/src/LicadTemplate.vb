@@ -16,7 +16,7 @@ Imports DRALAVIK.Globalisation.basMessagebox
 Public Class LiJig_PipeCenter
     Inherits LiJig_Template
     Private m_PipeOri As String
-    Private m_PipeOid As ObjectId = CType(Nothing, ObjectId)
+    Private m_PipeOid As ObjectId = Nothing
     Private m_HintAlreadyShown As Boolean = False
     'Constructor
     Public Sub New(ConfigNo As Integer,
@@ -26,7 +26,7 @@ Public Class LiJig_PipeCenter
         m_PipeOid = PipeOid
         ' When no pipe object is set, the step starts as a horizontal pipe running along X.
         ' This matches the "H" passed to the base constructor.
-        If m_PipeOid = CType(Nothing, ObjectId) Then
+        If m_PipeOid = Nothing Then
             m_PipeKind = "H"
             m_SupportOri = Vector3d.XAxis
             m_PipeOri = "X"
@@ -101,9 +101,7 @@ Public Class LiJig_PipeCenter
         ' Stores the cursor point as the pipe center. Sampler compares it before and after
         ' AcquirePoint to decide whether to redraw.
         If e.Context.PointComputed Then
-            ' Get the computed point
-            Dim compPt As Point3d = e.Context.ComputedPoint
-            m_PipeCenterPoint = compPt
+            m_PipeCenterPoint = e.Context.ComputedPoint
         End If
     End Sub
 
@@ -153,8 +151,7 @@ Public Class LiJig_PipeCenter
         ' The Finally block removes the monitor on every exit path. Without it the handler
         ' would keep overwriting the pipe center after the jig ends.
         Try
-            Dim resConfig As Integer = StartJig_internal()
-            Return resConfig
+            Return StartJig_internal()
         Catch ex As Exception
             LogAndPrint(ex)
             Return -2
@@ -246,7 +243,7 @@ Public Class LiJig_PipeCenter
                 ElseIf pdo.StringResult.ToUpper.Chars(0) = "F" Then
                     ' Clearing the pipe object brings the kind and orientation keywords back
                     ' on the next rebuild.
-                    m_PipeOid = CType(Nothing, ObjectId)
+                    m_PipeOid = Nothing
                     m_JigMessage = My.Resources.Resources.SelectThePipeCenterPointOrientationInXOrYA
 
                 ElseIf pdo.StringResult.ToUpper.Chars(0) = "P" Then
