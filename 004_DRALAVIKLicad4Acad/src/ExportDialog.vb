@@ -619,7 +619,7 @@ TheErrorHandler:
             Exit Sub
         End If
 
-        Dim lKastAnf As String = cbArtNo.Text
+        Dim strArtNo As String = cbArtNo.Text
         Dim dPSX77
         Dim myPoint As TypeDefs.Vector
         Dim wasVisible As Boolean
@@ -657,7 +657,7 @@ TheErrorHandler:
         If cbType.Text = "TYPE27.9.." Then
             LiEMass = LiBreiteEing
         End If
-        partSolid = LiPart.CreateLipart(lKastAnf)
+        partSolid = LiPart.CreateLipart(strArtNo)
         If partSolid Is Nothing Then
             MsgBox(My.Resources.No_geometry_elements_return_from_part_function)
         Else

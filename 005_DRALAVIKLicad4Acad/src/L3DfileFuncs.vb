@@ -466,8 +466,8 @@ Module L3DfileFuncs
         End If
         ' Is the support name valid?
         If HGmark2Db = "" Then
-            Dim a9 As Integer = New Random().Next(100000, 999999)
-            HGmark2Db = "DRALAVIK_" + a9.ToString()
+            Dim randomNo As Integer = New Random().Next(100000, 999999)
+            HGmark2Db = "DRALAVIK_" + randomNo.ToString()
         End If
         BlockGroup_Utils.MakeBlockNameValid(HGmark2Db)
         If HGmark2Db = "" Then
@@ -830,8 +830,8 @@ ExitNow:
         If HGmark2Db = "" Then
             ' Random.Next excludes the upper bound, so the generated suffix lies between 100000
             ' and 999998.
-            Dim a9 As Integer = New Random().Next(100000, 999999)
-            HGmark2Db = "DRALAVIK_" + a9.ToString()
+            Dim randomNo As Integer = New Random().Next(100000, 999999)
+            HGmark2Db = "DRALAVIK_" + randomNo.ToString()
         End If
         BlockGroup_Utils.MakeBlockNameValid(HGmark2Db)
         ' An empty name at this point aborts the import before anything is changed in the drawing.

@@ -219,13 +219,13 @@ Public Class SupportDef
                     Try
                         Using tr As Transaction = db.TransactionManager.StartTransaction()
                             Using DocumentLock As DocumentLock = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument
-                                Dim ss As Autodesk.ProcessPower.PnP3dObjects.Support = Nothing
-                                ss = tr.GetObject(GlobObjects.SelectedSupportOid, OpenMode.ForRead)
+                                Dim selSupport As Autodesk.ProcessPower.PnP3dObjects.Support = Nothing
+                                selSupport = tr.GetObject(GlobObjects.SelectedSupportOid, OpenMode.ForRead)
 
-                                If Not IsDBNull(ss) Then
-                                    Dim btr As BlockTableRecord = tr.GetObject(ss.SymbolId, OpenMode.ForRead) ' Support block reference or the DatabaseObject
+                                If Not IsDBNull(selSupport) Then
+                                    Dim btr As BlockTableRecord = tr.GetObject(selSupport.SymbolId, OpenMode.ForRead) ' Support block reference or the DatabaseObject
                                     If Not IsDBNull(btr) Then
-                                        xd = btr.XData ' Undergeordnetes Objekt XData from the Block of the ss Object in the database 
+                                        xd = btr.XData ' Undergeordnetes Objekt XData from the Block of the selSupport Object in the database 
                                     End If
                                 End If
                                 If xd <> Nothing Then
@@ -383,12 +383,12 @@ Public Class SupportDef
                         Else
                             If (JigKeywordResult.StringResult.ToUpper() = "NO") Then
                                 Try
-                                    Dim ss As Autodesk.ProcessPower.PnP3dObjects.Support = Nothing
-                                    ss = acTrans.GetObject(GlobObjects.SelectedSupportOid, OpenMode.ForRead)
+                                    Dim selSupport As Autodesk.ProcessPower.PnP3dObjects.Support = Nothing
+                                    selSupport = acTrans.GetObject(GlobObjects.SelectedSupportOid, OpenMode.ForRead)
                                     Dim xd As ResultBuffer = Nothing
-                                    If Not IsDBNull(ss) Then
+                                    If Not IsDBNull(selSupport) Then
 
-                                        Dim btr As BlockTableRecord = acTrans.GetObject(ss.SymbolId, OpenMode.ForRead) ' Support block reference
+                                        Dim btr As BlockTableRecord = acTrans.GetObject(selSupport.SymbolId, OpenMode.ForRead) ' Support block reference
                                         If Not IsDBNull(btr) Then
                                             xd = btr.XData
                                         End If
