@@ -1020,21 +1020,21 @@ TheErrorHandler:
             If IsNumeric(tbEdim.Text) = True Then
                 Dim iValue As Double
                 iValue = tbEdim.Text
-                If CDbl(tbEdim.Text) < System.Math.Min(CDbl(mydata_array(3, i_iArtNo)), CDbl(mydata_array(4, i_iArtNo))) Then
-                    tbEdim.Text = CStr(System.Math.Min(CDbl(mydata_array(3, i_iArtNo)), CDbl(mydata_array(4, i_iArtNo))))
+                Dim eMin As Double = System.Math.Min(CDbl(mydata_array(3, i_iArtNo)), CDbl(mydata_array(4, i_iArtNo)))
+                Dim eMax As Double = System.Math.Max(CDbl(mydata_array(3, i_iArtNo)), CDbl(mydata_array(4, i_iArtNo)))
+                If CDbl(tbEdim.Text) < eMin Then
+                    tbEdim.Text = CStr(eMin)
                     Beep()
                     MsgBox(My.Resources.Input_value_less_than_allowed_minimum, MsgBoxStyle.Critical)
                 End If
-                If CDbl(tbEdim.Text) > System.Math.Max(CDbl(mydata_array(3, i_iArtNo)), CDbl(mydata_array(4, i_iArtNo))) Then
-                    tbEdim.Text = CStr(System.Math.Max(CDbl(mydata_array(3, i_iArtNo)), CDbl(mydata_array(4, i_iArtNo))))
+                If CDbl(tbEdim.Text) > eMax Then
+                    tbEdim.Text = CStr(eMax)
                     Beep()
                     MsgBox(My.Resources.Input_value_greater_than_allowed_maximum, MsgBoxStyle.Critical)
                 End If
                 ' The position is the distance of E from row 3, whichever way the range runs.
                 iValue = System.Math.Abs(CDbl(tbEdim.Text) - CDbl(mydata_array(3, i_iArtNo)))
-                If iValue >= 0 Then
-                    tbBlockPos.Text = iValue
-                End If
+                tbBlockPos.Text = iValue
             End If
             DimChanging = False
         Catch

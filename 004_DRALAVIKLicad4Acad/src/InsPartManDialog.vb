@@ -843,8 +843,9 @@ Public Class InsPartManDialog
 
         d1 = tbEdim.Text
 
-                If CDbl(tbEdim.Text) < System.Math.Min(CDbl(mydata_array(3, idx)), CDbl(mydata_array(4, idx))) Then
-                    tbEdim.Text = System.Math.Min(CDbl(mydata_array(3, idx)), CDbl(mydata_array(4, idx)))
+                Dim eMin As Double = System.Math.Min(CDbl(mydata_array(3, idx)), CDbl(mydata_array(4, idx)))
+                If CDbl(tbEdim.Text) < eMin Then
+                    tbEdim.Text = eMin
                     Beep()
                     MsgBox(My.Resources.Input_value_less_than_allowed_minimum, MsgBoxStyle.Critical)
                 End If

@@ -39,11 +39,12 @@ Module xDataFuncs
                                    New TypedValue(DxfCode.ExtendedDataAsciiString, If(GlobalVars.Supportdata.Hangermark, "")))
         With GlobalVars.Supportdata
             If .ConnectionPoints IsNot Nothing Then
+                Dim MM2Units As Double = CDbl(UnitConverter.MM2AcadUnits(HostApplicationServices.WorkingDatabase))
                 rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "PipeCenter"))
-                rb.Add(New TypedValue(DxfCode.ExtendedDataXCoordinate, .PipeCenter * CDbl(UnitConverter.MM2AcadUnits(HostApplicationServices.WorkingDatabase))))
+                rb.Add(New TypedValue(DxfCode.ExtendedDataXCoordinate, .PipeCenter * MM2Units))
                 For i As Integer = 0 To .ConnectionPoints.Length - 1
                     rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "ConPt" & (i + 1)))
-                    rb.Add(New TypedValue(DxfCode.ExtendedDataXCoordinate, .ConnectionPoints(i) * CDbl(UnitConverter.MM2AcadUnits(HostApplicationServices.WorkingDatabase))))
+                    rb.Add(New TypedValue(DxfCode.ExtendedDataXCoordinate, .ConnectionPoints(i) * MM2Units))
                 Next
             End If
         End With
