@@ -256,6 +256,7 @@ Friend Module BlockGroup_Utils
                             btr.XData = Part.XData
                             btr.AppendEntity(Part)
                             btrId = bt.Add(btr)
+                            tr.AddNewlyCreatedDBObject(btr, True)
                         End Using
                     Else
                         ' Get the ObjectId of the BlockTableRecord
@@ -277,10 +278,10 @@ Friend Module BlockGroup_Utils
                             End If
                         Next
 
-                        ' An erased record with this name is replaced by a new definition. A
+                        ' When only erased records carry this name, a new definition is made. A
                         ' live record is only reused if it carries the DRALAVIK_PART app name;
                         ' otherwise the whole part fails with an exception.
-                        If btrId.IsErased Then
+                        If btrId.IsNull OrElse btrId.IsErased Then
                             ' New Blocktablerecord
                             Using btr As BlockTableRecord = New BlockTableRecord()
                                 btr.Name = BlockTableRecordName
@@ -294,6 +295,7 @@ Friend Module BlockGroup_Utils
                                 btr.XData = Part.XData
                                 btr.AppendEntity(Part)
                                 btrId = bt.Add(btr)
+                                tr.AddNewlyCreatedDBObject(btr, True)
                             End Using
                         Else
                             ' Check if Blocktablerecord (already existing and not erased) has DRALAVIK LICAD PART XDATA
@@ -564,12 +566,12 @@ Friend Module BlockGroup_Utils
     End Function
 
     ''' <summary>
-    ''' Normalises a name in place: trims it, cuts it to 32 characters and trims again. An empty
+    ''' Normalises a name in place: trims it, cuts it to 255 characters and trims again. An empty
     ''' result throws. Every character outside A-Z, a-z, 0-9 and "_" becomes "_", so "
     ''' Pipe-Clamp Ø20 " becomes "Pipe_Clamp__20".
     ''' </summary>
     Public Sub MakeBlockNameValid(ByRef BlockName As String)
-        BlockName = Trim(Left(Trim(BlockName), 32))
+        BlockName = Trim(Left(Trim(BlockName), 255))
 
         If BlockName.Equals(String.Empty) Then
             Throw New Exception(My.Resources.EmptyBlockNameFound)

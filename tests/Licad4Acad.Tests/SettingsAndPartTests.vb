@@ -145,6 +145,42 @@ Public Class SettingsAndPartTests
         End Try
     End Sub
 
+    ''' <summary>A part definition the user purged is made again by the next insert of that part; an article number that
+    ''' fills the first 32 characters of the name keeps one definition per L.</summary>
+    <Fact>
+    Public Sub PurgedPartIsDefinedAgainAndALongArticleNumberKeepsOneDefinitionPerL()
+        InsertCatalogue()
+        TestCatalog.Clear("TYP65")
+        TestCatalog.Insert("TYP65", "TypNr", "651200-HOT-DIP-GALVANISED", "l", 1200.0, "D2", 40.0)
+        Dim host = TestHost.Start()
+        Try
+            host.Execute("L4AL10PART")
+            Dim dlg = OpenForm(Of InsPartManDialog)()
+            Place(host, dlg, "TYPE74", "", "100,200,0")
+            ' The user erases the part and purges its definition; the erased record keeps the name.
+            Using tr = host.Database.TransactionManager.StartTransaction()
+                Dim ref = DirectCast(tr.GetObject(host.Database.BlockTableId, OpenMode.ForRead), BlockTable)(BlockTableRecord.ModelSpace)
+                ref = DirectCast(tr.GetObject(ref, OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId)().Single()
+                Dim definition = DirectCast(tr.GetObject(ref, OpenMode.ForWrite), BlockReference).BlockTableRecord
+                tr.GetObject(ref, OpenMode.ForWrite).Erase()
+                tr.GetObject(definition, OpenMode.ForWrite).Erase()
+                tr.Commit()
+            End Using
+            Assert.Empty(TestHost.AnswerBoxes(
+                Sub()
+                    Place(host, dlg, "TYPE74", "", "100,200,0")
+                    Place(host, dlg, "TYPE65, 66 & 67", "900", "0,0,0")
+                    Place(host, dlg, "TYPE65, 66 & 67", "1000", "0,0,0")
+                End Sub))
+            Assert.Equal({Type74Block,
+                          "DRALAVIK_651200_HOT_DIP_GALVANISED_E900 (0,0,0) (1001,DRALAVIK_PART) (1000,PartNo) (1000,651200-HOT-DIP-GALVANISED) (1000,Edim) (1040,900)",
+                          "DRALAVIK_651200_HOT_DIP_GALVANISED_E1000 (0,0,0) (1001,DRALAVIK_PART) (1000,PartNo) (1000,651200-HOT-DIP-GALVANISED) (1000,Edim) (1040,1000)"},
+                         Placed(host))
+        Finally
+            host.Finish()
+        End Try
+    End Sub
+
     ''' <summary>Another command that opens and closes the catalogue must leave the open dialog its connection.</summary>
     <Fact>
     Public Sub PartDialogStillReadsTheCatalogueAfterAnotherCommandUsedIt()
