@@ -476,9 +476,10 @@ Public Class LICAD
                     Try
                         Dim vDir As Vector3d = New Vector3d(SupportOrientation.X, SupportOrientation.Y, 0)
 
-                        ' The angle is in degrees from the X axis, from 0 to 180 with no sign, so
-                        ' (0,1,0) and (0,-1,0) both give 90. The Z component is dropped first.
-                        angle = Vector3d.XAxis.GetAngleTo(vDir) * (180 / Math.PI)
+                        ' The angle is in degrees from the X axis, counter-clockwise about Z from 0
+                        ' to 360, so (0,1,0) gives 90 and (0,-1,0) gives 270. The Z component is
+                        ' dropped first.
+                        angle = Vector3d.XAxis.GetAngleTo(vDir, Vector3d.ZAxis) * (180 / Math.PI)
                     Catch ex As Exception
                     End Try
 

@@ -184,6 +184,12 @@ Namespace Autodesk.AutoCAD.Geometry
             Return System.Math.Acos(System.Math.Max(-1.0, System.Math.Min(1.0, DotProduct(v) / l)))
         End Function
 
+        ''' <summary>Angle from this vector to v, 0..2pi, counter-clockwise seen from the tip of referenceVector.</summary>
+        Public Function GetAngleTo(v As Vector3d, referenceVector As Vector3d) As Double
+            Dim a As Double = GetAngleTo(v)
+            Return If(CrossProduct(v).DotProduct(referenceVector) < 0, 2 * System.Math.PI - a, a)
+        End Function
+
         ''' <summary>True for parallel and anti-parallel vectors; False if either is zero.</summary>
         Public Function IsParallelTo(v As Vector3d) As Boolean
             If IsZeroLength() OrElse v.IsZeroLength() Then Return False

@@ -117,6 +117,12 @@ Public Class Plant3DTests
             Assert.StartsWith("Licad4Plant3D_", mark)
             Assert.Equal({mark & " 4000,0,3000", "  4000,0,4400"}, found)
             Assert.Equal({"ConfigurationNumber 13", "PipeDiameter 200"}, IO.File.ReadAllLines(IO.Path.Combine(ProjectDir, mark & ".support.txt")).Take(2))
+
+            ' On a pipe that runs towards -Y, LICAD's X (along the pipe) is -Y and its Y (Z cross X) is +X.
+            IO.File.WriteAllLines(Environment.GetEnvironmentVariable("LICAD_STANDIN_PARTLIST"), {"PartNo X Y Z", "620001 10 20 100"})
+            Run(host, "ERASE", HandleOf(Of Pipe)(host), "PIPE", "0,10000,3000", "0,0,3000", "200")
+            Run(host, "L4PL10LICAD1", HandleOf(Of Pipe)(host), "500,4000,3100", "0,4000,4500")
+            Assert.Equal({"  20,3990,4400"}, Blocks(host).Skip(3))
         Finally
             host.Finish()
         End Try
