@@ -41,8 +41,11 @@ Public Class StartTests
         Assert.Empty(host.CommandNames)
 
         IO.File.WriteAllText(GlobalSettingsFile, "<ClsLicad4AcadGlobalXmlConfig><DatabaseName>/nowhere/catalog.fdb</DatabaseName></ClsLicad4AcadGlobalXmlConfig>")
+        ' The file is read while it may not be written, as in an installation folder that users may only read.
         Try
-            boxes = TestHost.AnswerBoxes(Sub() host = TestHost.Start())
+            Using IO.File.OpenRead(GlobalSettingsFile)
+                boxes = TestHost.AnswerBoxes(Sub() host = TestHost.Start())
+            End Using
         Finally
             IO.File.Delete(GlobalSettingsFile)
         End Try

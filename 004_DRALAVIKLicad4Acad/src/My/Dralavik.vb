@@ -253,7 +253,7 @@ Namespace My
                 ' keeps whatever value it had before.
                 Try
                     Dim globalXmlSerializer As New System.Xml.Serialization.XmlSerializer(GetType(ClsLicad4AcadGlobalXmlConfig))
-                    Dim globalFS As New FileStream(acadPlugInConfigFile, FileMode.Open)
+                    Dim globalFS As New FileStream(acadPlugInConfigFile, FileMode.Open, FileAccess.Read)
                     Dim globalReader As New System.Xml.XmlTextReader(globalFS)
                     ' With no resolver, an external DTD or entity that the file references is not
                     ' fetched.
