@@ -232,13 +232,14 @@ Module L3DfileFuncs
         Public Shared Function IsHeadline(ByVal currentLine As String) As Boolean
             InitPositions()
 
-            ' Columns are searched in the order of Names, and each search finds the first
-            ' occurrence of that text in the line. A name that is contained in an earlier header
-            ' word matches at that word's position.
+            ' Columns are searched in the order of Names, and each search finds the first header
+            ' word that equals the name. Only a name that is no header word of its own is found
+            ' inside another word, as Typ inside Type.
             For i As Integer = 0 To Names.Length - 1
 
                 ' if one column name is not found, the line is no headline
-                iColStartOffset(i) = InStr(currentLine, Names(i))
+                iColStartOffset(i) = InStr(" " & currentLine & " ", " " & Names(i) & " ")
+                If iColStartOffset(i) < 1 Then iColStartOffset(i) = InStr(currentLine, Names(i))
                 If iColStartOffset(i) < 1 Then
                     Return False
                 End If

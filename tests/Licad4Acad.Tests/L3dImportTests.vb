@@ -16,10 +16,10 @@ Public Class L3dImportTests
             "Height B-EG B-DB X-Coordinate    Angle   Y-Coordinate    Angle   Z-Coordinate    Angle   Hanger-mark",
             "6000 800 800 10000 0 5000 0 3000 90 " & mark}
         If withParts Then lines.AddRange({
-            "Type    Ori Rot90 Ori_Bottom E_DIM Pipe Width X-Value Y-Value Z-Value Top-Con No  Qty Weight   Material Description      Dimension           ",
-            "621234  0   0     0          0     0    0     0       0       100     0       1   1   0.50     S235     Bolt             M12x100",
-            "641050  1   0     0          0     0    0     0       0       400     0       2   1   1.25     S235     Buffer           D50",
-            "740080  0   1     0          0     0    0     150     0       1500    0       3   2   2.00     S355     Plate            80x80"})
+            "Type    Ori Rot90 Ori_Bottom E_DIM Pipe Width X-Value Y-Value Z-Value Top-Con No  Typ Qty Weight   Material Description      Dimension           ",
+            "621234  0   0     0          0     0    0     0       0       100     0       1   62  1   0.50     S235     Bolt             M12x100",
+            "641050  1   0     0          0     0    0     0       0       400     0       2   64  1   1.25     S235     Buffer           D50",
+            "740080  0   1     0          0     0    0     150     0       1500    0       3   74  2   2.00     S355     Plate            80x80"})
         Dim path As String = IO.Path.Combine(Folder, name)
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(path))
         IO.File.WriteAllLines(path, lines)
@@ -84,6 +84,7 @@ Public Class L3dImportTests
                            Assert.Equal("HM-001 MARKS 0,0,0 0", mark.TextString & " " & mark.Layer & " " & Text(mark.Position) & " " & mark.Rotation)
                            Assert.Equal({"DRALAVIK_621234 0,0,5900 0 0,0,1 0", "DRALAVIK_641050 0,0,5600 0 0,0,-1 0", "DRALAVIK_740080 150,0,4500 90 0,0,1 0"},
                                         ents.Skip(1).Select(Function(e) Text(DirectCast(e, BlockReference))))
+                           Assert.Equal({"62", "64", "74"}, DRALAVIK.Licad4Acad.GlobalVars.PartListData.Select(Function(p) p.Typ_NEW))
                            Return 0
                        End Function)
         Finally
