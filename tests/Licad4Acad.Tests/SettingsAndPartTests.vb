@@ -159,11 +159,10 @@ Public Class SettingsAndPartTests
             Place(host, dlg, "TYPE74", "", "100,200,0")
             ' The user erases the part and purges its definition; the erased record keeps the name.
             Using tr = host.Database.TransactionManager.StartTransaction()
-                Dim ref = DirectCast(tr.GetObject(host.Database.BlockTableId, OpenMode.ForRead), BlockTable)(BlockTableRecord.ModelSpace)
-                ref = DirectCast(tr.GetObject(ref, OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId)().Single()
-                Dim definition = DirectCast(tr.GetObject(ref, OpenMode.ForWrite), BlockReference).BlockTableRecord
-                tr.GetObject(ref, OpenMode.ForWrite).Erase()
-                tr.GetObject(definition, OpenMode.ForWrite).Erase()
+                Dim modelSpace = DirectCast(tr.GetObject(host.Database.BlockTableId, OpenMode.ForRead), BlockTable)(BlockTableRecord.ModelSpace)
+                Dim ref = DirectCast(tr.GetObject(DirectCast(tr.GetObject(modelSpace, OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId)().Single(), OpenMode.ForWrite), BlockReference)
+                ref.Erase()
+                tr.GetObject(ref.BlockTableRecord, OpenMode.ForWrite).Erase()
                 tr.Commit()
             End Using
             Assert.Empty(TestHost.AnswerBoxes(
